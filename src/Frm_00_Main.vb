@@ -317,7 +317,7 @@ Public Class Frm_00_Main
                 .Open()
                 Try
                     sSQL = "SELECT 自動バックアップ,自動バックアップ指定 "
-                    sSQL = sSQL & "FROM T＿基本情報 "
+                    sSQL = sSQL & "FROM Ｔ＿基本情報 "
                     '
                     With cm
                         .Connection = cn

@@ -205,10 +205,10 @@ Public Class Frm_Etc_UkeireIkkatsu
             For i As Integer = 0 To DtKoumoku.Rows.Count - 1
                 ' The four fields are joined by comma in the table's column order. For a row
                 ' (True, 書名, 120, 150) the line is "True,書名,120,150".
-                Strline = DtKoumoku(i)(0).ToString
-                Strline = Strline & "," & DtKoumoku(i)(1).ToString
-                Strline = Strline & "," & DtKoumoku(i)(2).ToString
-                Strline = Strline & "," & DtKoumoku(i)(3).ToString
+                Strline = DtKoumoku.Rows(i)(0).ToString
+                Strline = Strline & "," & DtKoumoku.Rows(i)(1).ToString
+                Strline = Strline & "," & DtKoumoku.Rows(i)(2).ToString
+                Strline = Strline & "," & DtKoumoku.Rows(i)(3).ToString
                 sw.WriteLine(Strline)
             Next
 

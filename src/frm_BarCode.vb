@@ -1,0 +1,4 @@
+Public Class frm_BarCode
+    Inherits Form
+    Public Property OwnerFormName As String
+End Class

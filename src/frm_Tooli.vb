@@ -1,0 +1,3 @@
+Public Class frm_Tooli
+    Inherits Form
+End Class
