@@ -6,6 +6,7 @@ Public Class Frm_00_Main
 #Region "変数宣言"
     Dim Connection As String                            '//<--追加
     Dim Back_s As String    '//<--追加
+    Dim blnExit As Boolean  '終了の確認に答えた後はTrue
 #End Region
 
     ''' <summary>
@@ -161,6 +162,8 @@ Public Class Frm_00_Main
         Dim cs As New cUnLHA
         Dim rtn As Long
 
+        ' Mono の Application.Exit は同じフォームの Closing をもう一度呼ぶので、答えた後は問い直さない
+        If blnExit Then Exit Sub
         Try
             If MessageBox.Show( _
                "「School PRO」を終了しますか？", _
@@ -169,6 +172,7 @@ Public Class Frm_00_Main
                MessageBoxIcon.Question, _
                MessageBoxDefaultButton.Button1) = _
                 Windows.Forms.DialogResult.Yes Then
+                blnExit = True
                 '４．自動バックアップチェック
                 If MessageBox.Show("「School PRO」を自動ﾊﾞｯｸｱｯﾌﾟを行い終了しますか？", _
                                    "「School PRO」自動ﾊﾞｯｸｱｯﾌﾟ確認", _

@@ -10,6 +10,8 @@ Module StartUp
         Dim frm_Mdi As New Form
         frm_Mdi.IsMdiContainer = True
         frm_Mdi.Text = "School　PRO　図書　for　Windows　Ver7"
+        frm_Mdi.StartPosition = FormStartPosition.Manual
+        frm_Mdi.Bounds = Screen.PrimaryScreen.WorkingArea
         frm_Mdi.WindowState = FormWindowState.Maximized
 
         Dim frm_00 As New Frm_00_Main
