@@ -361,7 +361,7 @@ Partial Public Class frm_122_Syosi
 
             AuthorNumMax = 0
             ' dpid limits the results to the iss-ndl-opac data provider.
-            Dim url As String = "https://ndlsearch.ndl.go.jp/api/opensearch?" & Key & "&dpid=iss-ndl-opac"
+            Dim url As String = System.Configuration.ConfigurationManager.AppSettings("NdlSearchUrl") & "/api/opensearch?" & Key & "&dpid=iss-ndl-opac"
 
             Try
                 Dim readerSettings As New System.Xml.XmlReaderSettings()
@@ -487,6 +487,7 @@ Partial Public Class frm_122_Syosi
                                         txt_Page = Microsoft.VisualBasic.StrConv(MyReader(0), VbStrConv.Narrow)
                                         txt_Page = txt_Page.Replace(".", "")
                                         txt_Page = txt_Page.Replace(" ", "")
+                                        If UBound(MyReader) > 0 Then txt_Size = Microsoft.VisualBasic.StrConv(MyReader(1), VbStrConv.Narrow)
 
                                     Case "identifier"
                                         'ISBN

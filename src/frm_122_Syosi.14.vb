@@ -86,7 +86,7 @@ Partial Public Class frm_122_Syosi
         If strQuery <> "" Then
 
             '## 2023_07_18 移行 - ADD - STR
-            strAPIURL = "https://ndlsearch.ndl.go.jp/api/sru?operation=searchRetrieve&version=1.2&recordSchema=dcndl&onlyBib=true&recordPacking=xml"
+            strAPIURL = System.Configuration.ConfigurationManager.AppSettings("NdlSearchUrl") & "/api/sru?operation=searchRetrieve&version=1.2&recordSchema=dcndl&onlyBib=true&recordPacking=xml"
             ' %3d is "=", %22 a double quote and %20 a space, so the query reads isbn="strQuery"
             ' AND dpid=iss-ndl-opac.
             strAPIURL = strAPIURL & "&query=isbn%3d%22" & strQuery & "%22"

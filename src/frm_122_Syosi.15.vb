@@ -82,7 +82,7 @@ Partial Public Class frm_122_Syosi
             Return False
         End If
 
-        Dim wUrl As String = "https://ndlsearch.ndl.go.jp/api/sru?operation=searchRetrieve" &
+        Dim wUrl As String = System.Configuration.ConfigurationManager.AppSettings("NdlSearchUrl") & "/api/sru?operation=searchRetrieve" &
                 "&version=1.2" &
                 "&recordSchema=dcndl" &
                 "&onlyBib=true" &

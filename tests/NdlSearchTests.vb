@@ -1,0 +1,188 @@
+Imports System.Configuration
+Imports System.IO
+
+''' <summary>
+''' 書誌データ検索の NDLサーチ（rad_JPN）：テストが起動した NDLサーチの代替サーバー（stubs/NdlSearch、
+''' 目録は stubs/NdlSearch/Catalogue.xml）に対して、受入画面から開いた書誌データ検索画面で検索する
+''' </summary>
+Public Class NdlSearchTests
+    Implements IClassFixture(Of NdlSearchServer)
+
+    '受入画面を表示し、書誌データ検索画面を開いて NDLサーチを選び、条件を入れて検索開始を押す
+    Private Shared Function Search(Optional isbn As String = "", Optional title As String = "", Optional reading As String = "",
+                                   Optional series As String = "", Optional author As String = "", Optional publisher As String = "",
+                                   Optional answerer As MessageBoxAnswerer = Nothing) As frm_122_Syosi
+        Dim ukeire As New frm_12_Ukeire
+        ukeire.Show()
+        frm_12_Ukeire.frm_12_Ukeire_Instance = ukeire
+        Dim f As New frm_122_Syosi
+        f.Show()
+        f.rad_JPN.PerformClick()
+        f.txt_No.Text = isbn
+        f.txt_BookName.Text = title
+        f.txt_YomiBook.Text = reading
+        f.txt_Series.Text = series
+        f.txt_Author.Text = author
+        f.txt_Publish.Text = publisher
+        f.Btn_Kensaku.PerformClick()
+        Return f
+    End Function
+
+    Private Shared Sub CloseAll(f As frm_122_Syosi)
+        f.Close()
+        frm_12_Ukeire.frm_12_Ukeire_Instance.Close()
+        frm_12_Ukeire.frm_12_Ukeire_Instance = Nothing
+    End Sub
+
+    Private Shared Function Titles(f As frm_122_Syosi) As String
+        Return String.Join("|", f.tblDate.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("書名"))))
+    End Function
+
+    'ISBN で検索すると、目録のその一冊が一行に詳細つきで出る（SRU、dcndl）
+    <Fact>
+    Public Sub IsbnSearch_ShowsTheBookInOneRowWithItsDetails()
+        Using answerer As New MessageBoxAnswerer()
+            Dim f = Search(isbn:="9784873991016")
+            Try
+                Assert.Empty(answerer.Texts)
+                Assert.Equal(1, f.tblDate.Rows.Count)
+                Dim r As DataRow = f.tblDate.Rows(0)
+                Assert.Equal("9784873991016", r("ISBN"))
+                Assert.Equal("ロボットのひみつ", r("書名"))
+                Assert.Equal("ﾛﾎﾞｯﾄ ﾉ ﾋﾐﾂ", r("書名ふりがな"))
+                Assert.Equal("青山みどり 文", r("著者名"))
+                Assert.Equal("ｱｵﾔﾏ ﾐﾄﾞﾘ", r("著者名ふりがな"))
+                Assert.Equal("あおぞら出版", r("出版社"))
+                Assert.Equal(2020, r("出版年"))
+                Assert.Equal(2800L, r("価格"))
+                Assert.Equal("しらべるずかん", r("叢書名等"))
+                Assert.Equal("ｼﾗﾍﾞﾙ ｽﾞｶﾝ", r("叢書名等かな"))
+                Assert.Equal("63p", r("頁数"))
+                Assert.Equal("29cm", r("判型"))
+                Assert.Equal("548.3", r("分類記号"))   'ndc9 の 548 より ndc10
+                Assert.Equal("ロボット", r("件名"))
+                Assert.Equal("ロボットが動くしくみを、写真と図でわかりやすく説明する。", r("内容"))
+                Assert.Equal("索引あり", r("付記事項"))
+                Assert.True(f.btn_copy.Enabled)
+            Finally
+                CloseAll(f)
+            End Try
+        End Using
+    End Sub
+
+    'ISBN は 13 桁・10 桁（末尾 X も）・ハイフンつきのどれでも同じ一冊。目録にないものは空の一覧、
+    'iss-ndl-opac にないものは iss-yunika を加えた二度目の問い合わせで見つかる
+    <Theory>
+    <InlineData("978-4-87399-101-6", "ロボットのひみつ", "9784873991016")>
+    <InlineData("4873991013", "ロボットのひみつ", "9784873991016")>
+    <InlineData("4-87399-101-3", "ロボットのひみつ", "9784873991016")>
+    <InlineData("487399103X", "はじめてのりょうり", "9784873991030")>
+    <InlineData("9784910123035", "ぐるぐるめいろ", "9784910123035")>
+    <InlineData("9784000000002", "", "")>
+    Public Sub IsbnSearch_FindsTheBookWhateverTheIsbnForm(isbn As String, expectedTitle As String, expectedIsbn As String)
+        Using answerer As New MessageBoxAnswerer()
+            Dim f = Search(isbn:=isbn)
+            Try
+                Assert.Empty(answerer.Texts)
+                Assert.Equal(expectedTitle, Titles(f))
+                If expectedIsbn <> "" Then Assert.Equal(expectedIsbn, CStr(f.tblDate.Rows(0)("ISBN")).Replace("-", ""))
+                Assert.Equal(expectedTitle <> "", f.btn_copy.Enabled)
+            Finally
+                CloseAll(f)
+            End Try
+        End Using
+    End Sub
+
+    '書名と著者名で検索すると、合う本がすべて詳細つきで出る（OpenSearch、RSS）
+    <Fact>
+    Public Sub TextSearch_ShowsEveryMatchingBookWithItsDetails()
+        Using answerer As New MessageBoxAnswerer()
+            Dim f = Search(title:="もり", author:="山川")
+            Try
+                Assert.Empty(answerer.Texts)
+                Assert.Equal("もりのおくりもの|もりのおんがくかい", Titles(f))
+                Dim r As DataRow = f.tblDate.Rows(0)
+                Assert.Equal("9784910123011", r("ISBN"))
+                Assert.Equal("ﾓﾘ ﾉ ｵｸﾘﾓﾉ", r("書名ふりがな"))
+                Assert.Equal("山川 はるか / 木下 太郎", r("著者名"))
+                Assert.Equal("ﾔﾏｶﾜ ﾊﾙｶ / ｷﾉｼﾀ ﾀﾛｳ", r("著者名ふりがな"))
+                Assert.Equal("みどりの森書房", r("出版社"))
+                Assert.Equal(2018, r("出版年"))
+                Assert.Equal(1400L, r("価格"))
+                Assert.Equal("もりのえほん", r("叢書名等"))
+                Assert.Equal("ﾓﾘ ﾉ ｴﾎﾝ", r("叢書名等かな"))
+                Assert.Equal("32p", r("頁数"))
+                Assert.Equal("27cm", r("判型"))
+                Assert.Equal("726.6", r("分類記号"))
+                Assert.Equal("読み聞かせ：4歳から", r("付記事項"))
+                Assert.Equal(1500L, f.tblDate.Rows(1)("価格"))
+                Assert.True(f.btn_copy.Enabled)
+            Finally
+                CloseAll(f)
+            End Try
+        End Using
+    End Sub
+
+    '該当なしはメッセージを出し、一覧は空
+    <Fact>
+    Public Sub TextSearch_NoMatch_ShowsMessage()
+        Using answerer As New MessageBoxAnswerer()
+            Dim f = Search(title:="そらとぶくじら")
+            Try
+                Assert.Equal({"該当する書誌データが存在しません。"}, answerer.Texts)
+                Assert.Equal(0, f.tblDate.Rows.Count)
+            Finally
+                CloseAll(f)
+            End Try
+        End Using
+    End Sub
+
+    'サービスが返した本のうち、書名・書名ふりがな・叢書名に入力どおりの文字を含むものだけが残る
+    '（サービスはかな・全角半角を区別せず、ふりがなと叢書名は全項目の any で探す）。著者名・出版社では絞らない
+    <Theory>
+    <InlineData("モリ", "", "", "", "", "モリーのたんけん")>
+    <InlineData("もり", "", "", "", "", "もりのおくりもの|もりのおんがくかい")>
+    <InlineData("", "ﾓﾘ", "", "", "", "もりのおくりもの|もりのおんがくかい|モリーのたんけん")>
+    <InlineData("", "", "もりのえほん", "", "", "もりのおくりもの|もりのおんがくかい")>
+    <InlineData("", "", "", "あおやま", "あおぞら出版", "ロボットのひみつ|うちゅうのふしぎ")>
+    Public Sub TextSearch_KeepsOnlyRowsContainingTheTypedText(title As String, reading As String, series As String, author As String, publisher As String, expected As String)
+        Using answerer As New MessageBoxAnswerer()
+            Dim f = Search(title:=title, reading:=reading, series:=series, author:=author, publisher:=publisher)
+            Try
+                Assert.Empty(answerer.Texts)
+                Assert.Equal(expected, Titles(f))
+            Finally
+                CloseAll(f)
+            End Try
+        End Using
+    End Sub
+
+End Class
+
+''' <summary>
+''' テスト用：NDLサーチの代替サーバー（テストの出力にある NdlSearch.exe）を、テストの設定 NdlSearchUrl が
+''' 指す 127.0.0.1 のポートで起動し、テストが済めば止める
+''' </summary>
+Public Class NdlSearchServer
+    Implements IDisposable
+
+    Private ReadOnly server As Process
+
+    Public Sub New()
+        Dim port As Integer = New Uri(ConfigurationManager.AppSettings("NdlSearchUrl")).Port
+        Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NdlSearch.exe")
+        server = Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & port) With {
+                               .UseShellExecute = False, .RedirectStandardOutput = True})
+        '待受開始の一行を待つ（起動できなければ出力なしで終わる）
+        If server.StandardOutput.ReadLine() Is Nothing Then
+            Throw New InvalidOperationException("NDLサーチ代替サーバーを 127.0.0.1:" & port & " で起動できません")
+        End If
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        server.Kill()
+        server.WaitForExit()
+        server.Dispose()
+    End Sub
+
+End Class
