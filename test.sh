@@ -8,4 +8,13 @@ export LANG=ja_JP.UTF-8 LC_ALL=ja_JP.UTF-8 MONO_IOMAP=all DOTNET_CLI_UI_LANGUAGE
 export MONO_REGISTRY_PATH="$PWD/tests/bin/registry"
 export PATH="$PWD/stubs/bin:$PATH" XDG_OPEN_LOG="$PWD/tests/bin/xdg-open.log"
 stubs/registry.sh
-xvfb-run -a -s "-screen 0 1280x1024x24" dotnet test tests "$@"
+dotnet build tests -v q -nologo
+# Mono の Application.StartupPath は起動した exe のフォルダなので、テストは出力先に置いた
+# xunit のコンソールランナーで実行する（dotnet test のテストホストは SDK のフォルダにある）
+out=tests/bin/Debug/net48
+set +e
+xvfb-run -a -s "-screen 0 1280x1024x24" mono "$out/xunit.console.exe" "$out/prjSchoolPRO7.Tests.dll" -parallel none "$@" | tee "$out/result.txt"
+rc=${PIPESTATUS[0]}
+set -e
+sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/echo "$((\1-\2-\3-\4)) passed, $((\2+\3)) failed, \4 skipped"/p' "$out/result.txt" | sh
+exit $rc

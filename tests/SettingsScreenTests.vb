@@ -1,0 +1,103 @@
+Imports System.IO
+Imports System.Reflection
+
+''' <summary>
+''' 運用情報・資料タブから開く画面：バージョン情報、API利用設定、受入一括の表示項目
+''' </summary>
+Public Class SettingsScreenTests
+
+    'メニューのボタンでモーダル画面を開き、表示中に inspect を実行する
+    Private Sub OpenFromMenu(Of T As Form)(button As Func(Of frm_01_Main, Button), inspect As Action(Of T))
+        Dim menu As New frm_01_Main
+        Dim failure As Exception = Nothing
+        Dim seen As Boolean = False
+        Dim tmr As New Timer With {.Interval = 200}
+        AddHandler tmr.Tick, Sub()
+                                 Dim dlg = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                                 If dlg Is Nothing OrElse Not dlg.Visible Then Return
+                                 tmr.Stop()
+                                 seen = True
+                                 Try
+                                     inspect(dlg)
+                                 Catch ex As Exception
+                                     failure = ex
+                                 End Try
+                                 If Not dlg.IsDisposed AndAlso dlg.Visible Then dlg.Close()
+                             End Sub
+        tmr.Start()
+        menu.Show()
+        button(menu).PerformClick()
+        tmr.Dispose()
+        menu.Dispose()
+        Assert.True(seen)
+        If failure IsNot Nothing Then Throw New Exception("画面の確認に失敗", failure)
+    End Sub
+
+    Private Sub Hover(c As Control)
+        GetType(Control).GetMethod("OnMouseHover", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub Version_ShowsTheProductVersionAndTheHoveredAddress()
+        OpenFromMenu(Of frm_Z9_Version)(Function(m) m.btn_Version,
+            Sub(dlg)
+                Assert.Equal(Application.ProductVersion, dlg.txt_SP_Version.Text)
+                Assert.NotEqual("", dlg.txt_OS_Name.Text)
+                Assert.Equal("", dlg.StatusLabel.Text)
+                Hover(dlg.txt_SP_URL)
+                Assert.StartsWith("http", dlg.StatusLabel.Text)
+                dlg.btn_Quit.PerformClick()
+                Assert.True(dlg.IsDisposed OrElse Not dlg.Visible)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ApiSettings_OpensWithItsOwnerAndBackClosesIt()
+        OpenFromMenu(Of Frm_KinokuniyaAPI)(Function(m) m.btn_KinokuniyaAPI,
+            Sub(dlg)
+                Assert.Equal("frm_01_Main", dlg.OwnerFormName)
+                dlg.btn_Exit.PerformClick()
+                Assert.True(dlg.IsDisposed OrElse Not dlg.Visible)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ColumnChooser_SavesTheEditedWidthsAndCancelKeepsTheFile()
+        Dim file As String = Path.Combine(Application.StartupPath, "DgKoumoku.txt")
+        Dim sjis = System.Text.Encoding.GetEncoding("shift_jis")
+        Dim original As String = IO.File.ReadAllText(file, sjis)
+        Try
+            'キャンセル：ファイルはそのまま、PpBlCancel は True
+            OpenFromMenu(Of Frm_Etc_UkeireIkkatsu)(Function(m) m.btn_UkeireIkkatsu,
+                Sub(dlg)
+                    dlg.PpDtKoumoku.Rows(1)("幅変更") = "999"
+                    dlg.BtnCancel.PerformClick()
+                    Assert.True(dlg.PpBlCancel)
+                End Sub)
+            Assert.Equal(original, IO.File.ReadAllText(file, sjis))
+
+            '全てはずす（先頭行は残る）、幅変更を入力して変更で保存
+            OpenFromMenu(Of Frm_Etc_UkeireIkkatsu)(Function(m) m.btn_UkeireIkkatsu,
+                Sub(dlg)
+                    dlg.BtnUnCk.PerformClick()
+                    dlg.PpDtKoumoku.Rows(1)("幅変更") = "150"
+                    dlg.BtnHozon.PerformClick()
+                End Sub)
+            Dim lines = IO.File.ReadAllLines(file, sjis)
+            Assert.StartsWith("True,", lines(0))
+            Assert.Equal("False,ISBN,120,150", lines(1))
+            Assert.All(lines.Skip(1), Sub(l) Assert.StartsWith("False,", l))
+
+            '全てチェック
+            OpenFromMenu(Of Frm_Etc_UkeireIkkatsu)(Function(m) m.btn_UkeireIkkatsu,
+                Sub(dlg)
+                    dlg.BtnCk.PerformClick()
+                    dlg.BtnHozon.PerformClick()
+                End Sub)
+            Assert.All(IO.File.ReadAllLines(file, sjis), Sub(l) Assert.StartsWith("True,", l))
+        Finally
+            IO.File.WriteAllText(file, original, sjis)
+        End Try
+    End Sub
+
+End Class
