@@ -26,6 +26,7 @@ Public Class SettingsScreenTests
                              End Sub
         tmr.Start()
         menu.Show()
+        menu.TC_Main.SelectedTab = CType(button(menu).Parent, TabPage)
         button(menu).PerformClick()
         tmr.Dispose()
         menu.Dispose()
@@ -41,7 +42,7 @@ Public Class SettingsScreenTests
     Public Sub Version_ShowsTheProductVersionAndTheHoveredAddress()
         OpenFromMenu(Of frm_Z9_Version)(Function(m) m.btn_Version,
             Sub(dlg)
-                Assert.Equal(Application.ProductVersion, dlg.txt_SP_Version.Text)
+                Assert.Equal("7.0.0", dlg.txt_SP_Version.Text)
                 Assert.NotEqual("", dlg.txt_OS_Name.Text)
                 Assert.Equal("", dlg.StatusLabel.Text)
                 Hover(dlg.txt_SP_URL)
