@@ -47,6 +47,14 @@ Public Class SettingsScreenTests
                 Assert.Equal("", dlg.StatusLabel.Text)
                 Hover(dlg.txt_SP_URL)
                 Assert.StartsWith("http", dlg.StatusLabel.Text)
+
+                'リンクのクリックはブラウザ（xdg-open の代役が記録する）にアドレスを渡す
+                Dim log As String = Environment.GetEnvironmentVariable("XDG_OPEN_LOG")
+                If File.Exists(log) Then File.Delete(log)
+                GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(
+                    dlg.txt_SP_URL, {New LinkLabelLinkClickedEventArgs(dlg.txt_SP_URL.Links(0))})
+                Assert.True(WaitFor(Function() File.Exists(log) AndAlso File.ReadAllText(log).Contains(vbLf)))
+                Assert.Equal(dlg.StatusLabel.Text, File.ReadAllText(log).Trim())
                 dlg.btn_Quit.PerformClick()
                 Assert.True(dlg.IsDisposed OrElse Not dlg.Visible)
             End Sub)
