@@ -166,13 +166,15 @@ End Class
 Public Class NdlSearchServer
     Implements IDisposable
 
-    Private ReadOnly server As Process
+    'System.Diagnostics.Process（プログラム側にも同名の代替があるので、System.dll のものを名前で取る）
+    Private ReadOnly server As Object
 
     Public Sub New()
         Dim port As Integer = New Uri(ConfigurationManager.AppSettings("NdlSearchUrl")).Port
         Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NdlSearch.exe")
-        server = Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & port) With {
-                               .UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim psi As New ProcessStartInfo("mono", """" & exe & """ " & port) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim tpProcess As Type = GetType(ProcessStartInfo).Assembly.GetType("System.Diagnostics.Process")
+        server = tpProcess.GetMethod("Start", {GetType(ProcessStartInfo)}).Invoke(Nothing, {psi})
         '待受開始の一行を待つ（起動できなければ出力なしで終わる）
         If server.StandardOutput.ReadLine() Is Nothing Then
             Throw New InvalidOperationException("NDLサーチ代替サーバーを 127.0.0.1:" & port & " で起動できません")
