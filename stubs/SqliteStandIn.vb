@@ -102,6 +102,7 @@ Namespace StandIn
         '   Len(x)         → LENGTH(x)
         '   DELETE * FROM  → DELETE FROM
         '   N'…'           → '…'
+        '   'a' + x        → 'a' || x         文字列リテラルとの + は連結
         ' IIF はSQLiteにそのままある。
         '-------------------------------------------------------------------------------
         Public Function Translate(ByVal strSql As String) As String
@@ -164,6 +165,12 @@ Namespace StandIn
                             sb.Append(strWord)
                             i = j
                     End Select
+                ElseIf c = "+"c AndAlso (sb.ToString().TrimEnd().EndsWith("'") OrElse
+                                         strSql.Substring(SkipSpace(strSql, i + 1)).StartsWith("'") OrElse
+                                         strSql.Substring(SkipSpace(strSql, i + 1)).StartsWith("N'")) Then
+                    '文字列リテラルと + でつなぐのは文字列の連結
+                    sb.Append("||")
+                    i += 1
                 Else
                     sb.Append(c)
                     i += 1
@@ -391,7 +398,6 @@ Namespace StandIn
     ''' コマンドの土台：CommandText を書き換えて SQLite で実行する
     ''' </summary>
     Public MustInherit Class StandInCommand
-        Implements IDisposable
 
         Private strText As String = ""
         Private ReadOnly prms As New StandInParameterCollection
@@ -462,16 +468,12 @@ Namespace StandIn
             Return cm
         End Function
 
-        Public Sub Dispose() Implements IDisposable.Dispose
-        End Sub
-
     End Class
 
     ''' <summary>
     ''' リーダーの土台：現在行が無いのに Item を読むと例外（本物と同じ）
     ''' </summary>
     Public Class StandInDataReader
-        Implements IDisposable
 
         Private ReadOnly cmLite As SqliteCommand
         Private ReadOnly rdLite As SqliteDataReader
@@ -500,12 +502,6 @@ Namespace StandIn
         Public ReadOnly Property FieldCount() As Integer
             Get
                 Return rdLite.FieldCount
-            End Get
-        End Property
-
-        Public ReadOnly Property IsClosed() As Boolean
-            Get
-                Return blnClosed
             End Get
         End Property
 
@@ -549,10 +545,6 @@ Namespace StandIn
             cnOwner.Readers.Remove(Me)
         End Sub
 
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Close()
-        End Sub
-
     End Class
 
     ''' <summary>
@@ -578,12 +570,6 @@ Namespace StandIn
         Public Sub Clear()
             lst.Clear()
         End Sub
-
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return lst.Count
-            End Get
-        End Property
 
         Friend ReadOnly Property Items() As List(Of StandInParameter)
             Get
