@@ -106,8 +106,8 @@ Public Class WelcomeTests
         If Directory.Exists(dir) Then Directory.Delete(dir, True)
         Try
             Dim texts = CloseProgram(DialogResult.Yes, DialogResult.Yes)
-            Assert.Equal(3, texts.Count)
-            Assert.Contains("Backup", texts(2))
+            Assert.Contains("ﾊﾞｯｸｱｯﾌﾟに失敗しました", texts.Last())
+            Assert.False(File.Exists(Path.Combine(dir, "Backup_SP6.Bak")))
         Finally
             Directory.CreateDirectory(dir)
         End Try
