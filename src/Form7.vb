@@ -204,8 +204,16 @@ Public Class Form7
         styleRow.BackColor = Color.White
 
 
-        'DataGridの初期設定
-        DataGridView1.DataSource = dt
+        'DataGridの初期設定（Mono の DataGridView は表を結び付けると新しい行の追加で例外になり、
+        '列の自動サイズが有効なまま列を足しても例外になるので、列と行を直接入れてから自動サイズにする）
+        DataGridView1.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
+        For Each dc As DataColumn In dt.Columns
+            DataGridView1.Columns.Add(dc.ColumnName, dc.ColumnName)
+        Next
+        For Each dr As DataRow In dt.Rows
+            DataGridView1.Rows.Add(dr.ItemArray)
+        Next
+        DataGridView1.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
         '必要に応じてDataGridの各列の設定をする
         DataGridView1.Columns("GKenmei").Width = 150
         DataGridView1.Columns("GKenmei").ReadOnly = False

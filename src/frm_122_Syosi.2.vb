@@ -80,9 +80,6 @@ Partial Public Class frm_122_Syosi
         If txt_YomiAuthor.TextLength <> 0 Then Bn = 1
         If txt_Publish.Text <> "" Then Bn = 1
 
-        If Bn = 1 Then
-            Btn_Kensaku_Click(sender, e)
-        End If
         '*************************************************************************/
 
         txt_Code.Text = prjSchoolPRO7.frm_12_Ukeire.frm_12_Ukeire_Instance.txt_Code.Text '2020日本語国立　追加
@@ -107,6 +104,11 @@ Partial Public Class frm_122_Syosi
             rad_click()
         ElseIf rad_NAC.Checked = True Then
             rad_click()
+        End If
+
+        ' 自動検索は rad_click の後（rad_click は一覧を消すため）
+        If Bn = 1 Then
+            Btn_Kensaku_Click(sender, e)
         End If
 
     End Sub
