@@ -112,7 +112,6 @@ Partial Public Class frm_122_Syosi
             If r.HasRows = False Then
                 CreateDG_MeiboList_NAC = False
 
-                Exit Function
             End If
 
             Do While r.Read

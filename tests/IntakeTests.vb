@@ -1,0 +1,253 @@
+''' <summary>
+''' 受入画面：書誌検索を開く、選んだ書誌を受け取る、学習件名の拡大編集
+''' </summary>
+Public Class IntakeTests
+
+    <Fact>
+    Public Sub Search_RunsOnOpenWithTheCriteriaAndCopyFillsTheIntake()
+        Dim ukeire = ShowIntake()
+        Try
+            ukeire.TextBox7.Text = "ねこ"
+            WithDialog(Of frm_122_Syosi)(Sub() ukeire.btn_Syosi.PerformClick(),
+                Sub(dlg)
+                    '条件が渡され、開いたときに検索済み（前方一致）
+                    Assert.Equal("ねこ", dlg.txt_BookName.Text)
+                    Assert.True(dlg.RadioButton1.Checked)
+                    Assert.Equal("資料名1", dlg.Label1.Text)
+                    Assert.Equal("ねこのたび|ねこのなつやすみ", Titles(dlg))
+                    Assert.Equal("検索結果　-　[ 1 / 2 ]", dlg.Grid_Date.CaptionText)
+                    Assert.True(dlg.btn_copy.Enabled)
+
+                    dlg.Grid_Date.CurrentRowIndex = RowOf(dlg, "ねこのたび")
+                    dlg.btn_copy.PerformClick()
+                    Assert.False(dlg.Visible)
+                End Sub)
+
+            Assert.Equal("9784900101012", ukeire.txt_ISBN.Text)
+            Assert.Equal("ねこのたび", ukeire.txt_BookName.Text)
+            Assert.Equal("ネコノタビ", ukeire.txt_BookName_Y.Text)
+            Assert.Equal("山田花子", ukeire.txt_Author.Text)
+            Assert.Equal("ヤマダハナコ", ukeire.txt_Author_Y.Text)
+            Assert.Equal("ひまわり書房", ukeire.cmb_Publish.Text)
+            Assert.Equal("2019", ukeire.txt_Year.Text)
+            Assert.Equal("1300", ukeire.txt_Cost.Text)
+            Assert.Equal("1430", ukeire.txt_Price.Text)
+            Assert.Equal("ひまわりえほん", ukeire.txt_Series.Text)
+            Assert.Equal("ヒマワリエホン", ukeire.txt_Series_Y.Text)
+            Assert.Equal("32p", ukeire.txt_Page.Text)
+            Assert.Equal("絵本", ukeire.cob_Baitai.Text)
+            Assert.Equal("726", ukeire.txt_Bunrui.Text)
+            Assert.Equal("ねこ", ukeire.txt_Matter.Text)
+            Assert.Equal("27cm", ukeire.txt_Size.Text)
+            Assert.Equal("ネ", ukeire.txt_Tosyo.Text)
+            Assert.Equal("ねこ", ukeire.TextBox7.Text)
+            Assert.Equal(1, ukeire.chkMarc)
+        Finally
+            ukeire.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Cancel_WritesTheCriteriaBackAndTheyComeBackOnTheNextSearch()
+        Dim ukeire = ShowIntake()
+        Try
+            ukeire.TextBox9.Text = "佐藤"
+            WithDialog(Of frm_122_Syosi)(Sub() ukeire.btn_Syosi.PerformClick(),
+                Sub(dlg)
+                    Assert.Equal("うちゅうのふしぎ|ほしのずかん", Titles(dlg))
+                    dlg.txt_Author.Text = ""
+                    dlg.txt_BookName.Text = "ほし"
+                    dlg.RadioButton2.Checked = True
+                    dlg.txt_Publish.Text = "あおぞら出版"
+                    dlg.btn_cancel.PerformClick()
+                    Assert.False(dlg.Visible)
+                End Sub)
+
+            Assert.Equal("ほし", ukeire.TextBox7.Text)
+            Assert.Equal("1", ukeire.Label11.Text)
+            Assert.Equal("", ukeire.TextBox9.Text)
+            Assert.Equal("あおぞら出版", ukeire.cmb_Publish.Text)
+            Assert.Equal("", ukeire.txt_BookName.Text)
+
+            '戻った条件（部分一致）でもう一度開く
+            WithDialog(Of frm_122_Syosi)(Sub() ukeire.btn_Syosi.PerformClick(),
+                Sub(dlg)
+                    Assert.True(dlg.RadioButton2.Checked)
+                    Assert.Equal("ほしのずかん", Titles(dlg))
+                End Sub)
+        Finally
+            ukeire.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LearningTopics_ZoomEditorRoundTrips()
+        Dim ukeire = ShowIntake()
+        Try
+            Dim two As String = "算数``サンスウ``12ﾍﾟｰｼﾞ``理科``リカ``3ﾍﾟｰｼﾞ``"
+            ukeire.txt_GaksyMatter.Text = two
+            WithDialog(Of Form7)(Sub() ukeire.btn_GaksyMatter.PerformClick(),
+                Sub(zoom)
+                    Dim g = zoom.DataGridView1
+                    Assert.Equal("txt_GaksyMatter", zoom.Txt_CtlName.Text)
+                    Assert.Equal(3, g.Rows.Count)
+                    Assert.Equal("理科", g.Rows(1).Cells(0).Value)
+                    Assert.Equal("3ﾍﾟｰｼﾞ", g.Rows(1).Cells(2).Value)
+
+                    '新しい行に3つ目を入れて閉じる
+                    Dim values() As String = {"国語", "コクゴ", "5ﾍﾟｰｼﾞ"}
+                    For c As Integer = 0 To 2
+                        g.CurrentCell = g.Rows(2).Cells(c)
+                        g.BeginEdit(True)
+                        g.EditingControl.Text = values(c)
+                    Next
+                    zoom.Btn_閉じる.PerformClick()
+                End Sub)
+            Dim three As String = two & "国語``コクゴ``5ﾍﾟｰｼﾞ``"
+            Assert.Equal(three, ukeire.txt_GaksyMatter.Text)
+
+            '閉じる以外で閉じたときは書き戻さない
+            WithDialog(Of Form7)(Sub() ukeire.btn_GaksyMatter.PerformClick(),
+                Sub(zoom)
+                    Assert.Equal(4, zoom.DataGridView1.Rows.Count)
+                    zoom.DataGridView1.Rows(0).Cells(0).Value = "音楽"
+                    zoom.Close()
+                End Sub)
+            Assert.Equal(three, ukeire.txt_GaksyMatter.Text)
+        Finally
+            ukeire.Dispose()
+        End Try
+    End Sub
+
+    '別置記号・分類記号の E/P から媒体種別、それ以外の分類記号は分類へ
+    <Theory>
+    <InlineData("ねこのたび", "絵本", "726")>
+    <InlineData("ねこのなつやすみ", "絵本", "")>
+    <InlineData("ももたろう", "紙芝居", "913")>
+    <InlineData("うちゅうのふしぎ", "", "440")>
+    Public Sub Copy_MapsEAndPToTheMediaType(title As String, baitai As String, bunrui As String)
+        Dim ukeire = CopyFromSearch(title, Nothing)
+        Assert.Equal(baitai, ukeire.cob_Baitai.Text)
+        Assert.Equal(bunrui, ukeire.txt_Bunrui.Text)
+        ukeire.Dispose()
+    End Sub
+
+    '図書記号の無い書誌は、図書記号項目に従って資料名か著者名の読みの先頭1文字か2文字
+    <Theory>
+    <InlineData("資料名1", "ネ")>
+    <InlineData("資料名2", "ネコ")>
+    <InlineData("著者名1", "ヤ")>
+    <InlineData("著者名2", "ヤマ")>
+    <InlineData("", "")>
+    Public Sub Copy_DerivesTheBookMarkFromTheReading(rule As String, tosyo As String)
+        Dim ukeire = CopyFromSearch("ねこのたび", Sub(dlg) dlg.Label1.Text = rule)
+        Assert.Equal(tosyo, ukeire.txt_Tosyo.Text)
+        ukeire.Dispose()
+    End Sub
+
+    '税込価格は本体価格×（1＋税率/100）の切り捨て、税率が無ければ空
+    <Theory>
+    <InlineData("10", "1430")>
+    <InlineData("8", "1404")>
+    <InlineData("", "")>
+    Public Sub Copy_ComputesThePriceWithTax(zei As String, price As String)
+        Dim saved As String = mdlComm.S_Zei
+        Try
+            mdlComm.S_Zei = zei
+            Dim ukeire = CopyFromSearch("ねこのたび", Nothing)
+            Assert.Equal("1300", ukeire.txt_Cost.Text)
+            Assert.Equal(price, ukeire.txt_Price.Text)
+            ukeire.Dispose()
+        Finally
+            mdlComm.S_Zei = saved
+        End Try
+    End Sub
+
+    '書誌検索のウェイト表（Weight1 = 1, 2, 3）ごとのチェックデジット
+    <Theory>
+    <InlineData(1, 11, 0, 4)>
+    <InlineData(2, 10, 0, 6)>
+    <InlineData(3, 10, 1, 3)>
+    Public Sub CheckDigit_ForEachWeightTable(table As Integer, modulus As Integer, flg As Integer, digit As Integer)
+        Dim weights()() As Long = {New Long() {7, 6, 5, 4, 3, 2, 7, 6, 5, 4, 3, 2},
+                                   New Long() {1, 2, 1, 2, 1, 2, 1, 2, 1, 2, 1, 2},
+                                   New Long() {1, 3, 1, 3, 1, 3, 1, 3, 1, 3, 1, 3}}
+        '本体は右詰め：1234567 は末尾7つのウェイトに掛かる（表1：2,7,6,5,4,3,2 → 106、106 Mod 11 = 7、11 - 7 = 4）
+        Dim body As Long = If(table = 3, 1234568, 1234567)
+        Assert.Equal(digit, getCheckDigit(body, weights(table - 1), modulus, flg))
+    End Sub
+
+    <Fact>
+    Public Sub IsNull_CountsEmptyTextAsNull()
+        Assert.True(IsNull(Nothing))
+        Assert.True(IsNull(DBNull.Value))
+        Assert.True(IsNull(""))
+        Assert.False(IsNull("0"))
+    End Sub
+
+    '書名で書誌検索を開き（自動検索）、その書名の行をコピーした受入画面を返す
+    Private Function CopyFromSearch(title As String, before As Action(Of frm_122_Syosi)) As frm_12_Ukeire
+        Dim ukeire = ShowIntake()
+        ukeire.TextBox7.Text = title
+        WithDialog(Of frm_122_Syosi)(Sub() ukeire.btn_Syosi.PerformClick(),
+            Sub(dlg)
+                If before IsNot Nothing Then before(dlg)
+                dlg.Grid_Date.CurrentRowIndex = RowOf(dlg, title)
+                dlg.btn_copy.PerformClick()
+            End Sub)
+        Return ukeire
+    End Function
+
+End Class
+
+''' <summary>
+''' 受入画面から開く画面をテストから動かす
+''' </summary>
+Public Module IntakeDriver
+
+    '受入画面を表示する（表示中の受入画面として共有される）
+    Public Function ShowIntake() As frm_12_Ukeire
+        Dim ukeire As New frm_12_Ukeire
+        ukeire.Show()
+        Application.DoEvents()
+        Return ukeire
+    End Function
+
+    ''' <summary>
+    ''' open でモーダル画面を開き、表示中に act を実行する（act の後も開いていれば閉じる）。
+    ''' act の中の失敗は画面が閉じてから投げ直す。
+    ''' </summary>
+    Public Sub WithDialog(Of T As Form)(open As Action, act As Action(Of T))
+        Dim failure As Exception = Nothing
+        Dim seen As Boolean = False
+        Dim tmr As New Timer With {.Interval = 200}
+        AddHandler tmr.Tick, Sub()
+                                 Dim dlg = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                                 If dlg Is Nothing OrElse Not dlg.Visible Then Return
+                                 tmr.Stop()
+                                 seen = True
+                                 Try
+                                     act(dlg)
+                                 Catch ex As Exception
+                                     failure = ex
+                                 End Try
+                                 If Not dlg.IsDisposed AndAlso dlg.Visible Then dlg.Close()
+                             End Sub
+        tmr.Start()
+        open()
+        tmr.Dispose()
+        Assert.True(seen)
+        If failure IsNot Nothing Then Throw New Exception("画面での確認に失敗", failure)
+    End Sub
+
+    '検索結果の書名（並べ替えて | でつなぐ）
+    Public Function Titles(dlg As frm_122_Syosi) As String
+        Return String.Join("|", dlg.tblDate.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("書名"))).OrderBy(Function(s) s, StringComparer.Ordinal))
+    End Function
+
+    '検索結果でその書名の行番号
+    Public Function RowOf(dlg As frm_122_Syosi, title As String) As Integer
+        Return dlg.tblDate.Rows.IndexOf(dlg.tblDate.Rows.Cast(Of DataRow)().First(Function(r) CStr(r("書名")) = title))
+    End Function
+
+End Module
