@@ -69,6 +69,46 @@ Public Class SearchTests
                    End Sub)
     End Sub
 
+    'TRC（SJIS・UTF8 とも TrcDB.mdb）：選ぶと全件が一覧され、ISBN・書名・著者名で探せる
+    <Theory>
+    <InlineData("TRC")>
+    <InlineData("TRCUTF8")>
+    Public Sub Trc_ListsTheTableAndSearchesIt(source As String)
+        WithSearch(Sub(dlg)
+                       If source = "TRC" Then dlg.rad_TRC.PerformClick() Else dlg.rad_TRCUTF8.PerformClick()
+                       Assert.Equal("うさぎのパンやさん|うちゅうのふしぎ|はじめてのりょうり|むかしのまちのくらし", Titles(dlg))
+                       Assert.True(dlg.btn_copy.Enabled)
+
+                       dlg.txt_No.Text = "9784909999122"
+                       Assert.Equal("うちゅうのふしぎ", Search(dlg))
+                       dlg.txt_No.Text = ""
+                       dlg.txt_BookName.Text = "はじめて"
+                       Assert.Equal("はじめてのりょうり", Search(dlg))
+                       dlg.txt_BookName.Text = ""
+                       dlg.txt_Author.Text = "森田"
+                       Assert.Equal("うさぎのパンやさん|はじめてのりょうり", Search(dlg))
+                   End Sub)
+    End Sub
+
+    'DORNENIA（BookDataConnection の Bookdata）：ISBN・書名・著者名、該当なしはコピー不可
+    <Fact>
+    Public Sub Dornenia_SearchesTheBookDatabase()
+        WithSearch(Sub(dlg)
+                       dlg.rad_NAC.PerformClick()
+                       dlg.txt_No.Text = "9784881230121"
+                       Assert.Equal("もりのおんがくかい", Search(dlg))
+                       dlg.txt_No.Text = ""
+                       dlg.txt_Author.Text = "佐藤"
+                       Assert.Equal("うみのいきもの|きょうりゅうのひみつ", Search(dlg))
+                       dlg.txt_Author.Text = ""
+                       dlg.txt_BookName.Text = "ひみつ"
+                       dlg.RadioButton2.Checked = True
+                       Assert.Equal("きょうりゅうのひみつ", Search(dlg))
+                       dlg.txt_BookName.Text = "ありません"
+                       Assert.Equal("", Search(dlg))
+                   End Sub)
+    End Sub
+
     '条件なし、1～8桁のISBNはメッセージを出して検索しない（ISBNは消す）
     <Fact>
     Public Sub Search_RejectsNoCriterionAndAShortIsbn()
