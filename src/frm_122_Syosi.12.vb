@@ -114,6 +114,9 @@ Partial Public Class frm_122_Syosi
 
             End If
 
+            'Mono の DataGrid は結び付けたままの空の表に行を足すと現在行が動かなくなるので、読み込む間は外す
+            Grid_Date.DataSource = Nothing
+
             Do While r.Read
                 '取得結果をグリッドへ追加する。
                 tblDate.Rows.Add(New Object() {r("ISBN1"), CType(r("書名1"), String), r("書名ふりがな1"), _
@@ -123,6 +126,7 @@ Partial Public Class frm_122_Syosi
                 tblDate.AcceptChanges()
             Loop
 
+            Grid_Date.DataSource = tblDate
             If tblDate.Rows.Count = 0 Then
                 btn_copy.Enabled = False
                 Grid_Date.CaptionText = "検索結果 - 該当データなし"
@@ -131,7 +135,6 @@ Partial Public Class frm_122_Syosi
                 Grid_Date.CaptionText = "検索結果　-　[ " & Format(Grid_Date.CurrentCell.RowNumber + 1, "#,###") & " / " & Format(tblDate.Rows.Count, "#,###") & " ]"
                 Grid_Date.Select(Grid_Date.CurrentCell.RowNumber)
             End If
-            Grid_Date.DataSource = tblDate
 
 
         Catch ex As Exception

@@ -212,6 +212,8 @@ Partial Public Class frm_122_Syosi
 
             '読み込むデータセット
             DR = cmd.ExecuteReader()
+            'Mono の DataGrid は結び付けたままの空の表に行を足すと現在行が動かなくなるので、読み込む間は外す
+            Me.Grid_Date.DataSource = Nothing
             'データがある場合
             If DR.HasRows = True Then
                 Do Until DR.Read = False
@@ -238,21 +240,21 @@ Partial Public Class frm_122_Syosi
                 Loop
             End If
 
+            ' tblDate is the same instance on every search, so clearing its rows at the top also
+            ' empties the grid when a query fails.
+            Me.Grid_Date.DataSource = tblDate
+
             If tblDate.Rows.Count = 0 Then
                 Me.btn_copy.Enabled = False
                 Me.Grid_Date.CaptionText = "検索結果 - 該当データなし"
             Else
                 Me.btn_copy.Enabled = True
-                ' The position comes from the grid's current cell before the new DataSource is set
-                ' below. "#,###" adds thousands separators, for example "[ 1 / 1,234 ]".
+                ' The position comes from the grid's current cell after the DataSource is set
+                ' above. "#,###" adds thousands separators, for example "[ 1 / 1,234 ]".
                 Me.Grid_Date.CaptionText = "検索結果　-　[ " & Format(Grid_Date.CurrentCell.RowNumber + 1, "#,###") & " / " & Format(tblDate.Rows.Count, "#,###") & " ]"
 
                 Grid_Date.Select(Grid_Date.CurrentCell.RowNumber)
             End If
-
-            ' tblDate is the same instance on every search, so clearing its rows at the top also
-            ' empties the grid when a query fails.
-            Me.Grid_Date.DataSource = tblDate
 
 
         Catch ex As Exception
@@ -594,6 +596,8 @@ Partial Public Class frm_122_Syosi
 
             '読み込むデータセット
             DR = cmd.ExecuteReader()
+            'Mono の DataGrid は結び付けたままの空の表に行を足すと現在行が動かなくなるので、読み込む間は外す
+            Me.Grid_Date.DataSource = Nothing
             'データがある場合
             If DR.HasRows = True Then
                 Do Until DR.Read = False
@@ -604,6 +608,7 @@ Partial Public Class frm_122_Syosi
                 Loop
             End If
 
+            Me.Grid_Date.DataSource = tblDate
             If tblDate.Rows.Count = 0 Then
                 Me.btn_copy.Enabled = False
                 Me.Grid_Date.CaptionText = "検索結果 - 該当データなし"
@@ -613,7 +618,6 @@ Partial Public Class frm_122_Syosi
                 Grid_Date.Select(Grid_Date.CurrentCell.RowNumber)
             End If
 
-            Me.Grid_Date.DataSource = tblDate
 
         Catch ex As Exception
             If Cn IsNot Nothing Then Cn.Close()
