@@ -403,6 +403,8 @@ Partial Public Class frm_122_Syosi
                 Else
 
                     AuthorNumMax = 0
+                    'Mono の DataGrid は結び付けたままの空の表に行を足すと現在行が動かなくなるので、読み込む間は外す
+                    Grid_Date.DataSource = Nothing
                     ' 反復処理する  
                     Using xmlReader = System.Xml.XmlReader.Create(url)
 
@@ -652,6 +654,7 @@ Partial Public Class frm_122_Syosi
                     Next
                     tblDate.AcceptChanges()
                 End If
+                Grid_Date.DataSource = tblDate
                 If uD <> 2 Then
                     If tblDate.Rows.Count = 0 Then
                         btn_copy.Enabled = False
@@ -664,8 +667,6 @@ Partial Public Class frm_122_Syosi
                         Grid_Date.Select(Grid_Date.CurrentCell.RowNumber)
                     End If
                 End If
-
-                Grid_Date.DataSource = tblDate
 
             Catch ex As System.Exception
                 ' The raw exception text is shown before the fixed message. Exit Sub skips the

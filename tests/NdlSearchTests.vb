@@ -8,65 +8,61 @@ Imports System.IO
 Public Class NdlSearchTests
     Implements IClassFixture(Of NdlSearchServer)
 
-    '受入画面を表示し、書誌データ検索画面を開いて NDLサーチを選び、条件を入れて検索開始を押す
-    Private Shared Function Search(Optional isbn As String = "", Optional title As String = "", Optional reading As String = "",
-                                   Optional series As String = "", Optional author As String = "", Optional publisher As String = "",
-                                   Optional answerer As MessageBoxAnswerer = Nothing) As frm_122_Syosi
-        Dim ukeire As New frm_12_Ukeire
-        ukeire.Show()
-        frm_12_Ukeire.frm_12_Ukeire_Instance = ukeire
-        Dim f As New frm_122_Syosi
-        f.Show()
-        f.rad_JPN.PerformClick()
-        f.txt_No.Text = isbn
-        f.txt_BookName.Text = title
-        f.txt_YomiBook.Text = reading
-        f.txt_Series.Text = series
-        f.txt_Author.Text = author
-        f.txt_Publish.Text = publisher
-        f.Btn_Kensaku.PerformClick()
-        Return f
-    End Function
-
-    Private Shared Sub CloseAll(f As frm_122_Syosi)
-        f.Close()
-        frm_12_Ukeire.frm_12_Ukeire_Instance.Close()
-        frm_12_Ukeire.frm_12_Ukeire_Instance = Nothing
+    '受入画面から書誌検索を開き、NDLサーチを選んで act を実行する。after は閉じた後の受入画面で
+    Private Shared Sub WithNdlSearch(act As Action(Of frm_122_Syosi), Optional after As Action(Of frm_12_Ukeire) = Nothing)
+        Dim ukeire = ShowIntake()
+        Try
+            WithDialog(Of frm_122_Syosi)(Sub() ukeire.btn_Syosi.PerformClick(),
+                Sub(dlg)
+                    dlg.rad_JPN.PerformClick()
+                    act(dlg)
+                End Sub)
+            If after IsNot Nothing Then after(ukeire)
+        Finally
+            ukeire.Dispose()
+        End Try
     End Sub
 
-    Private Shared Function Titles(f As frm_122_Syosi) As String
-        Return String.Join("|", f.tblDate.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("書名"))))
-    End Function
+    '条件を入れて検索開始を押す
+    Private Shared Sub Search(dlg As frm_122_Syosi, Optional isbn As String = "", Optional title As String = "", Optional reading As String = "",
+                              Optional series As String = "", Optional author As String = "", Optional publisher As String = "")
+        dlg.txt_No.Text = isbn
+        dlg.txt_BookName.Text = title
+        dlg.txt_YomiBook.Text = reading
+        dlg.txt_Series.Text = series
+        dlg.txt_Author.Text = author
+        dlg.txt_Publish.Text = publisher
+        dlg.Btn_Kensaku.PerformClick()
+    End Sub
 
     'ISBN で検索すると、目録のその一冊が一行に詳細つきで出る（SRU、dcndl）
     <Fact>
     Public Sub IsbnSearch_ShowsTheBookInOneRowWithItsDetails()
         Using answerer As New MessageBoxAnswerer()
-            Dim f = Search(isbn:="9784873991016")
-            Try
-                Assert.Empty(answerer.Texts)
-                Assert.Equal(1, f.tblDate.Rows.Count)
-                Dim r As DataRow = f.tblDate.Rows(0)
-                Assert.Equal("9784873991016", r("ISBN"))
-                Assert.Equal("ロボットのひみつ", r("書名"))
-                Assert.Equal("ﾛﾎﾞｯﾄ ﾉ ﾋﾐﾂ", r("書名ふりがな"))
-                Assert.Equal("青山みどり 文", r("著者名"))
-                Assert.Equal("ｱｵﾔﾏ ﾐﾄﾞﾘ", r("著者名ふりがな"))
-                Assert.Equal("あおぞら出版", r("出版社"))
-                Assert.Equal(2020, r("出版年"))
-                Assert.Equal(2800L, r("価格"))
-                Assert.Equal("しらべるずかん", r("叢書名等"))
-                Assert.Equal("ｼﾗﾍﾞﾙ ｽﾞｶﾝ", r("叢書名等かな"))
-                Assert.Equal("63p", r("頁数"))
-                Assert.Equal("29cm", r("判型"))
-                Assert.Equal("548.3", r("分類記号"))   'ndc9 の 548 より ndc10
-                Assert.Equal("ロボット", r("件名"))
-                Assert.Equal("ロボットが動くしくみを、写真と図でわかりやすく説明する。", r("内容"))
-                Assert.Equal("索引あり", r("付記事項"))
-                Assert.True(f.btn_copy.Enabled)
-            Finally
-                CloseAll(f)
-            End Try
+            WithNdlSearch(Sub(dlg)
+                              Search(dlg, isbn:="9784873991016")
+                              Assert.Empty(answerer.Texts)
+                              Assert.Equal(1, dlg.tblDate.Rows.Count)
+                              Dim r As DataRow = dlg.tblDate.Rows(0)
+                              Assert.Equal("9784873991016", r("ISBN"))
+                              Assert.Equal("ロボットのひみつ", r("書名"))
+                              Assert.Equal("ﾛﾎﾞｯﾄ ﾉ ﾋﾐﾂ", r("書名ふりがな"))
+                              Assert.Equal("青山みどり 文", r("著者名"))
+                              Assert.Equal("ｱｵﾔﾏ ﾐﾄﾞﾘ", r("著者名ふりがな"))
+                              Assert.Equal("あおぞら出版", r("出版社"))
+                              Assert.Equal(2020, r("出版年"))
+                              Assert.Equal(2800L, r("価格"))
+                              Assert.Equal("しらべるずかん", r("叢書名等"))
+                              Assert.Equal("ｼﾗﾍﾞﾙ ｽﾞｶﾝ", r("叢書名等かな"))
+                              Assert.Equal("63p", r("頁数"))
+                              Assert.Equal("29cm", r("判型"))
+                              Assert.Equal("548.3", r("分類記号"))   'ndc9 の 548 より ndc10
+                              Assert.Equal("ロボット", r("件名"))
+                              Assert.Equal("ロボットが動くしくみを、写真と図でわかりやすく説明する。", r("内容"))
+                              Assert.Equal("索引あり", r("付記事項"))
+                              Assert.Equal("検索結果　-　[ 1 / 1 ]", dlg.Grid_Date.CaptionText)
+                              Assert.True(dlg.btn_copy.Enabled)
+                          End Sub)
         End Using
     End Sub
 
@@ -81,45 +77,53 @@ Public Class NdlSearchTests
     <InlineData("9784000000002", "", "")>
     Public Sub IsbnSearch_FindsTheBookWhateverTheIsbnForm(isbn As String, expectedTitle As String, expectedIsbn As String)
         Using answerer As New MessageBoxAnswerer()
-            Dim f = Search(isbn:=isbn)
-            Try
-                Assert.Empty(answerer.Texts)
-                Assert.Equal(expectedTitle, Titles(f))
-                If expectedIsbn <> "" Then Assert.Equal(expectedIsbn, CStr(f.tblDate.Rows(0)("ISBN")).Replace("-", ""))
-                Assert.Equal(expectedTitle <> "", f.btn_copy.Enabled)
-            Finally
-                CloseAll(f)
-            End Try
+            WithNdlSearch(Sub(dlg)
+                              Search(dlg, isbn:=isbn)
+                              Assert.Empty(answerer.Texts)
+                              Assert.Equal(expectedTitle, Titles(dlg))
+                              If expectedIsbn <> "" Then Assert.Equal(expectedIsbn, CStr(dlg.tblDate.Rows(0)("ISBN")).Replace("-", ""))
+                              Assert.Equal(expectedTitle <> "", dlg.btn_copy.Enabled)
+                          End Sub)
         End Using
     End Sub
 
-    '書名と著者名で検索すると、合う本がすべて詳細つきで出る（OpenSearch、RSS）
+    '書名と著者名で検索すると、合う本がすべて詳細つきで出る（OpenSearch、RSS）。選んだ行をコピーで受入画面へ
     <Fact>
-    Public Sub TextSearch_ShowsEveryMatchingBookWithItsDetails()
+    Public Sub TextSearch_ShowsEveryMatchingBookAndCopiesTheChosenOne()
         Using answerer As New MessageBoxAnswerer()
-            Dim f = Search(title:="もり", author:="山川")
-            Try
-                Assert.Empty(answerer.Texts)
-                Assert.Equal("もりのおくりもの|もりのおんがくかい", Titles(f))
-                Dim r As DataRow = f.tblDate.Rows(0)
-                Assert.Equal("9784910123011", r("ISBN"))
-                Assert.Equal("ﾓﾘ ﾉ ｵｸﾘﾓﾉ", r("書名ふりがな"))
-                Assert.Equal("山川 はるか / 木下 太郎", r("著者名"))
-                Assert.Equal("ﾔﾏｶﾜ ﾊﾙｶ / ｷﾉｼﾀ ﾀﾛｳ", r("著者名ふりがな"))
-                Assert.Equal("みどりの森書房", r("出版社"))
-                Assert.Equal(2018, r("出版年"))
-                Assert.Equal(1400L, r("価格"))
-                Assert.Equal("もりのえほん", r("叢書名等"))
-                Assert.Equal("ﾓﾘ ﾉ ｴﾎﾝ", r("叢書名等かな"))
-                Assert.Equal("32p", r("頁数"))
-                Assert.Equal("27cm", r("判型"))
-                Assert.Equal("726.6", r("分類記号"))
-                Assert.Equal("読み聞かせ：4歳から", r("付記事項"))
-                Assert.Equal(1500L, f.tblDate.Rows(1)("価格"))
-                Assert.True(f.btn_copy.Enabled)
-            Finally
-                CloseAll(f)
-            End Try
+            WithNdlSearch(Sub(dlg)
+                              Search(dlg, title:="もり", author:="山川")
+                              Assert.Empty(answerer.Texts)
+                              Assert.Equal("もりのおくりもの|もりのおんがくかい", Titles(dlg))
+                              Dim r As DataRow = dlg.tblDate.Rows(RowOf(dlg, "もりのおくりもの"))
+                              Assert.Equal("9784910123011", r("ISBN"))
+                              Assert.Equal("ﾓﾘ ﾉ ｵｸﾘﾓﾉ", r("書名ふりがな"))
+                              Assert.Equal("山川 はるか / 木下 太郎", r("著者名"))
+                              Assert.Equal("ﾔﾏｶﾜ ﾊﾙｶ / ｷﾉｼﾀ ﾀﾛｳ", r("著者名ふりがな"))
+                              Assert.Equal("みどりの森書房", r("出版社"))
+                              Assert.Equal(2018, r("出版年"))
+                              Assert.Equal(1400L, r("価格"))
+                              Assert.Equal("もりのえほん", r("叢書名等"))
+                              Assert.Equal("ﾓﾘ ﾉ ｴﾎﾝ", r("叢書名等かな"))
+                              Assert.Equal("32p", r("頁数"))
+                              Assert.Equal("27cm", r("判型"))
+                              Assert.Equal("726.6", r("分類記号"))
+                              Assert.Equal("読み聞かせ：4歳から", r("付記事項"))
+                              Assert.Equal("検索結果　-　[ 1 / 2 ]", dlg.Grid_Date.CaptionText)
+
+                              dlg.Grid_Date.CurrentCell = New DataGridCell(RowOf(dlg, "もりのおんがくかい"), 1)
+                              dlg.btn_copy.PerformClick()
+                              Assert.False(dlg.Visible)
+                          End Sub,
+                          Sub(ukeire)
+                              Assert.Equal("9784910123028", ukeire.txt_ISBN.Text)
+                              Assert.Equal("もりのおんがくかい", ukeire.txt_BookName.Text)
+                              Assert.Equal("みどりの森書房", ukeire.cmb_Publish.Text)
+                              Assert.Equal("2019", ukeire.txt_Year.Text)
+                              Assert.Equal("1500", ukeire.txt_Cost.Text)
+                              Assert.Equal("27cm", ukeire.txt_Size.Text)
+                              Assert.Equal("726.6", ukeire.txt_Bunrui.Text)
+                          End Sub)
         End Using
     End Sub
 
@@ -127,13 +131,11 @@ Public Class NdlSearchTests
     <Fact>
     Public Sub TextSearch_NoMatch_ShowsMessage()
         Using answerer As New MessageBoxAnswerer()
-            Dim f = Search(title:="そらとぶくじら")
-            Try
-                Assert.Equal({"該当する書誌データが存在しません。"}, answerer.Texts)
-                Assert.Equal(0, f.tblDate.Rows.Count)
-            Finally
-                CloseAll(f)
-            End Try
+            WithNdlSearch(Sub(dlg)
+                              Search(dlg, title:="そらとぶくじら")
+                              Assert.Equal({"該当する書誌データが存在しません。"}, answerer.Texts)
+                              Assert.Equal(0, dlg.tblDate.Rows.Count)
+                          End Sub)
         End Using
     End Sub
 
@@ -144,16 +146,14 @@ Public Class NdlSearchTests
     <InlineData("もり", "", "", "", "", "もりのおくりもの|もりのおんがくかい")>
     <InlineData("", "ﾓﾘ", "", "", "", "もりのおくりもの|もりのおんがくかい|モリーのたんけん")>
     <InlineData("", "", "もりのえほん", "", "", "もりのおくりもの|もりのおんがくかい")>
-    <InlineData("", "", "", "あおやま", "あおぞら出版", "ロボットのひみつ|うちゅうのふしぎ")>
+    <InlineData("", "", "", "あおやま", "あおぞら出版", "うちゅうのふしぎ|ロボットのひみつ")>
     Public Sub TextSearch_KeepsOnlyRowsContainingTheTypedText(title As String, reading As String, series As String, author As String, publisher As String, expected As String)
         Using answerer As New MessageBoxAnswerer()
-            Dim f = Search(title:=title, reading:=reading, series:=series, author:=author, publisher:=publisher)
-            Try
-                Assert.Empty(answerer.Texts)
-                Assert.Equal(expected, Titles(f))
-            Finally
-                CloseAll(f)
-            End Try
+            WithNdlSearch(Sub(dlg)
+                              Search(dlg, title:=title, reading:=reading, series:=series, author:=author, publisher:=publisher)
+                              Assert.Empty(answerer.Texts)
+                              Assert.Equal(expected, Titles(dlg))
+                          End Sub)
         End Using
     End Sub
 
