@@ -14,3 +14,5 @@ fi
 if ! locale -a 2>/dev/null | grep -qi '^ja_JP.utf8$'; then
     localedef -i ja_JP -f UTF-8 ja_JP.UTF-8
 fi
+# The TRC import's file dialog opens in the desktop folder, which a desktop user has.
+mkdir -p "$HOME/Desktop"
