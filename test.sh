@@ -13,7 +13,7 @@ dotnet build tests -v q -nologo
 # xunit のコンソールランナーで実行する（dotnet test のテストホストは SDK のフォルダにある）
 out=tests/bin/Debug/net48
 set +e
-xvfb-run -a -s "-screen 0 1280x1024x24" mono "$out/xunit.console.exe" "$out/prjSchoolPRO7.Tests.dll" -parallel none "$@" | tee "$out/result.txt"
+timeout 1800 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$out/xunit.console.exe" "$out/prjSchoolPRO7.Tests.dll" -parallel none "$@" | tee "$out/result.txt"
 rc=${PIPESTATUS[0]}
 set -e
 sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/echo "$((\1-\2-\3-\4)) passed, $((\2+\3)) failed, \4 skipped"/p' "$out/result.txt" | sh
