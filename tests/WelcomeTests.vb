@@ -47,6 +47,10 @@ Public Class WelcomeTests
             Assert.True(menu.Visible)
             Assert.Equal({"資料", "貸出返却", "傾向分析", "利用者", "運用情報"},
                          menu.TC_Main.TabPages.Cast(Of TabPage)().Select(Function(p) p.Text).ToArray())
+
+            '資料タブの受入は受入画面をコンテナの中に開く
+            menu.btn_Ukeire.PerformClick()
+            Assert.True(container.MdiChildren.OfType(Of frm_12_Ukeire)().Single().Visible)
         Finally
             container.Dispose()
         End Try
