@@ -253,6 +253,8 @@ Partial Public Class frm_122_Syosi
         ' lookup.
         If txt_No.Text <> "" Then
             Key = Replace(txt_No.Text, "-", "")
+            'Mono の DataGrid は結び付けたままの空の表に行を足すと現在行が動かなくなるので、読み込む間は外す
+            Grid_Date.DataSource = Nothing
             JPNBookSearch_BookData2(Key)  ' ISBNから、本のデータを引き抜く
 
             '書誌データがなかった場合、ISBNで同名本検索を行い、１件でもあれば書誌検索行う
@@ -260,6 +262,7 @@ Partial Public Class frm_122_Syosi
                 JPNBookSearch_BookData2_(Key)
             End If
 
+            Grid_Date.DataSource = tblDate
             If tblDate.Rows.Count = 0 Then
                 btn_copy.Enabled = False
                 Grid_Date.CaptionText = "検索結果 - 該当データなし"
@@ -273,7 +276,6 @@ Partial Public Class frm_122_Syosi
                 Grid_Date.Select(Grid_Date.CurrentCell.RowNumber)
             End If
 
-            Grid_Date.DataSource = tblDate
             txt_No.Focus()
         Else
             If Len(txt_BookName.Text) > 0 Then
