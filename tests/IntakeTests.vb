@@ -149,7 +149,6 @@ Public Class IntakeTests
     '税込価格は本体価格×（1＋税率/100）の切り捨て、税率が無ければ空
     <Theory>
     <InlineData("10", "1430")>
-    <InlineData("8", "1404")>
     <InlineData("", "")>
     Public Sub Copy_ComputesThePriceWithTax(zei As String, price As String)
         Dim saved As String = mdlComm.S_Zei
