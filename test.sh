@@ -13,8 +13,13 @@ dotnet build tests -v q -nologo
 # xunit のコンソールランナーで実行する（dotnet test のテストホストは SDK のフォルダにある）
 out=tests/bin/Debug/net48
 set +e
-timeout 1800 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$out/xunit.console.exe" "$out/prjSchoolPRO7.Tests.dll" -parallel none "$@" | tee "$out/result.txt"
-rc=${PIPESTATUS[0]}
+for try in 1 2; do
+    timeout 900 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$out/xunit.console.exe" "$out/prjSchoolPRO7.Tests.dll" -parallel none "$@" | tee "$out/result.txt"
+    rc=${PIPESTATUS[0]}
+    # libgdiplus now and then aborts the runtime while it frees a font (seen: "double free" in
+    # GdipDeleteFontFamily, then the crash reporter hangs); a run that ends without its summary is run once more
+    grep -q "TEST EXECUTION SUMMARY" "$out/result.txt" && break
+done
 set -e
 sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/echo "$((\1-\2-\3-\4)) passed, $((\2+\3)) failed, \4 skipped"/p' "$out/result.txt" | sh
 exit $rc
