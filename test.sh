@@ -10,11 +10,12 @@ export PATH="$PWD/stubs/bin:$PATH" XDG_OPEN_LOG="$PWD/tests/bin/xdg-open.log"
 stubs/registry.sh
 dotnet build tests -v q -nologo
 # Mono の Application.StartupPath は起動した exe のフォルダなので、テストは出力先に置いた
-# xunit のコンソールランナーで実行する（dotnet test のテストホストは SDK のフォルダにある）
+# xunit のコンソールランナーで実行する（dotnet test のテストホストは SDK のフォルダにある）。
+# AppDomain は使わない（Mono はテスト後の AppDomain の終了で止まることがある）
 out=tests/bin/Debug/net48
 set +e
 for try in 1 2; do
-    timeout 900 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$out/xunit.console.exe" "$out/prjSchoolPRO7.Tests.dll" -parallel none "$@" | tee "$out/result.txt"
+    timeout 900 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$out/xunit.console.exe" "$out/prjSchoolPRO7.Tests.dll" -parallel none -noappdomain "$@" | tee "$out/result.txt"
     rc=${PIPESTATUS[0]}
     # libgdiplus now and then aborts the runtime while it frees a font (seen: "double free" in
     # GdipDeleteFontFamily, then the crash reporter hangs); a run that ends without its summary is run once more

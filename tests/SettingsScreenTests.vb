@@ -42,7 +42,7 @@ Public Class SettingsScreenTests
     Public Sub Version_ShowsTheProductVersionAndTheHoveredAddress()
         OpenFromMenu(Of frm_Z9_Version)(Function(m) m.btn_Version,
             Sub(dlg)
-                Assert.Equal("7.0.0", dlg.txt_SP_Version.Text)
+                Assert.Equal(Application.ProductVersion, dlg.txt_SP_Version.Text)
                 Assert.NotEqual("", dlg.txt_OS_Name.Text)
                 Assert.Equal("", dlg.StatusLabel.Text)
                 Hover(dlg.txt_SP_URL)
