@@ -3,9 +3,8 @@
 '
 ' この機械には SQL Server が無いので、文を SQLite（Mono.Data.Sqlite）に渡す。
 '   ・接続文字列の Initial Catalog（または Database）がデータベース名。
-'     そのファイルは <プログラムのフォルダ>/SqlData/<名前>.db で、初めて開くとき（または
-'     作成元の方が新しいとき）に <プログラムのフォルダ>/Database/<名前>.sql から作る。
-'     プログラムのフォルダは prjSchoolPRO7.exe のあるフォルダ（起動時は Application.StartupPath）。
+'     そのファイルは <Application.StartupPath>/SqlData/<名前>.db で、初めて開くときに
+'     <Application.StartupPath>/Database/<名前>.sql から作る。
 '   ・USE [名前]; でデータベースを切り替える。
 '   ・BACKUP DATABASE [名前] TO DISK = N'<パス>' WITH … INIT|NOINIT … で、データベースの中身を
 '     <パス> に SQL のテキスト（見出し・CREATE 文・INSERT 文）で書く（INIT は上書き、NOINIT は追記）。
@@ -44,7 +43,7 @@ Namespace Global.System.Data.SqlClient
         Friend Shared Function OpenSqlDatabase(ByVal strName As String) As SqliteConnection
             Directory.CreateDirectory(DataFolder())
             Return OpenDatabaseFile(ResolvePath(Path.Combine(DataFolder(), strName & ".db")),
-                                    ResolvePath(Path.Combine(ProgramFolder(), "Database", strName & ".sql")),
+                                    ResolvePath(Path.Combine(Application.StartupPath, "Database", strName & ".sql")),
                                     "データベース """ & strName & """ を開けません。")
         End Function
 

@@ -20,18 +20,9 @@ Namespace StandIn
     ''' </summary>
     Public Module SqliteStandIn
 
-        ''' <summary>
-        ''' プログラム（prjSchoolPRO7.exe）のあるフォルダ。起動したプログラムでは Application.StartupPath と同じ。
-        ''' テストの実行では StartupPath がテストホストのフォルダになるので、こちらを使う
-        ''' （影のコピーから読み込まれても元の場所を指す CodeBase から求める）。
-        ''' </summary>
-        Public Function ProgramFolder() As String
-            Return Path.GetDirectoryName(New Uri(GetType(SqliteStandIn).Assembly.CodeBase).LocalPath)
-        End Function
-
         'SQL Server 代替のデータフォルダ（プログラムの隣）
         Public Function DataFolder() As String
-            Return Path.Combine(ProgramFolder(), "SqlData")
+            Return Path.Combine(Application.StartupPath, "SqlData")
         End Function
 
         ''' <summary>
@@ -58,12 +49,11 @@ Namespace StandIn
         End Function
 
         ''' <summary>
-        ''' データベースファイルを開く。ファイルが無いとき、または作成元スクリプトの方が新しいときは
-        ''' スクリプトから作り直す。どちらも無ければ strMissing の文言で例外。
+        ''' データベースファイルを開く。ファイルが無いときは作成元スクリプトから作る。
+        ''' どちらも無ければ strMissing の文言で例外。
         ''' </summary>
         Public Function OpenDatabaseFile(ByVal strDbFile As String, ByVal strScript As String, ByVal strMissing As String) As SqliteConnection
-            If File.Exists(strScript) AndAlso
-               (Not File.Exists(strDbFile) OrElse File.GetLastWriteTimeUtc(strScript) > File.GetLastWriteTimeUtc(strDbFile)) Then
+            If Not File.Exists(strDbFile) AndAlso File.Exists(strScript) Then
                 CreateFromScript(strDbFile, strScript)
             End If
             If Not File.Exists(strDbFile) Then
