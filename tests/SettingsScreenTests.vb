@@ -9,29 +9,13 @@ Public Class SettingsScreenTests
     'メニューのボタンでモーダル画面を開き、表示中に inspect を実行する
     Private Sub OpenFromMenu(Of T As Form)(button As Func(Of frm_01_Main, Button), inspect As Action(Of T))
         Dim menu As New frm_01_Main
-        Dim failure As Exception = Nothing
-        Dim seen As Boolean = False
-        Dim tmr As New Timer With {.Interval = 200}
-        AddHandler tmr.Tick, Sub()
-                                 Dim dlg = Application.OpenForms.OfType(Of T)().FirstOrDefault()
-                                 If dlg Is Nothing OrElse Not dlg.Visible Then Return
-                                 tmr.Stop()
-                                 seen = True
-                                 Try
-                                     inspect(dlg)
-                                 Catch ex As Exception
-                                     failure = ex
-                                 End Try
-                                 If Not dlg.IsDisposed AndAlso dlg.Visible Then dlg.Close()
-                             End Sub
-        tmr.Start()
-        menu.Show()
-        menu.TC_Main.SelectedTab = CType(button(menu).Parent, TabPage)
-        button(menu).PerformClick()
-        tmr.Dispose()
-        menu.Dispose()
-        Assert.True(seen)
-        If failure IsNot Nothing Then Throw New Exception("画面の確認に失敗", failure)
+        Try
+            menu.Show()
+            menu.TC_Main.SelectedTab = CType(button(menu).Parent, TabPage)
+            WithDialog(Of T)(Sub() button(menu).PerformClick(), inspect)
+        Finally
+            menu.Dispose()
+        End Try
     End Sub
 
     Private Sub Hover(c As Control)

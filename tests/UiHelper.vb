@@ -3,7 +3,7 @@ Imports System.Threading
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' テスト用：モーダルなメッセージボックスやダイアログをタイマーから閉じ、その文言を記録する
+''' テスト用：モーダルなメッセージボックスやダイアログをタイマーから閉じ、その文言を記録する。受入画面と、そこから開く画面を動かす
 ''' </summary>
 Public Module UiHelper
 
@@ -58,6 +58,51 @@ Public Module UiHelper
             Thread.Sleep(20)
         Loop
         Return True
+    End Function
+
+    '受入画面を表示する（表示中の受入画面として共有される）
+    Public Function ShowIntake() As frm_12_Ukeire
+        Dim ukeire As New frm_12_Ukeire
+        ukeire.Show()
+        Application.DoEvents()
+        Return ukeire
+    End Function
+
+    ''' <summary>
+    ''' open でモーダル画面を開き、表示中に act を実行する（act の後も開いていれば閉じる）。
+    ''' act の中の失敗は画面が閉じてから投げ直す。
+    ''' </summary>
+    Public Sub WithDialog(Of T As Form)(open As Action, act As Action(Of T))
+        Dim failure As Exception = Nothing
+        Dim seen As Boolean = False
+        Dim tmr As New System.Windows.Forms.Timer With {.Interval = 200}
+        AddHandler tmr.Tick, Sub()
+                                 Dim dlg = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                                 If dlg Is Nothing OrElse Not dlg.Visible Then Return
+                                 tmr.Stop()
+                                 seen = True
+                                 Try
+                                     act(dlg)
+                                 Catch ex As Exception
+                                     failure = ex
+                                 End Try
+                                 If Not dlg.IsDisposed AndAlso dlg.Visible Then dlg.Close()
+                             End Sub
+        tmr.Start()
+        open()
+        tmr.Dispose()
+        Assert.True(seen)
+        If failure IsNot Nothing Then Throw New Exception("画面での確認に失敗", failure)
+    End Sub
+
+    '検索結果の書名（並べ替えて | でつなぐ）
+    Public Function Titles(dlg As frm_122_Syosi) As String
+        Return String.Join("|", dlg.tblDate.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("書名"))).OrderBy(Function(s) s, StringComparer.Ordinal))
+    End Function
+
+    '検索結果でその書名の行番号
+    Public Function RowOf(dlg As frm_122_Syosi, title As String) As Integer
+        Return dlg.tblDate.Rows.IndexOf(dlg.tblDate.Rows.Cast(Of DataRow)().First(Function(r) CStr(r("書名")) = title))
     End Function
 
 End Module
