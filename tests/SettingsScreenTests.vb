@@ -69,16 +69,23 @@ Public Class SettingsScreenTests
                 End Sub)
             Assert.Equal(original, IO.File.ReadAllText(file, sjis))
 
-            '全てはずす（先頭行は残る）、幅変更を入力して変更で保存
+            '全てはずす（先頭行は残る）、幅変更を編集欄に入力し（数字でないものは 0 になる）、変更で保存
             OpenFromMenu(Of Frm_Etc_UkeireIkkatsu)(Function(m) m.btn_UkeireIkkatsu,
                 Sub(dlg)
                     dlg.BtnUnCk.PerformClick()
-                    dlg.PpDtKoumoku.Rows(1)("幅変更") = "150"
+                    Dim g = dlg.DgKoumoku
+                    For Each typed In {(1, "150"), (6, "ab")}
+                        g.CurrentCell = g(3, typed.Item1)
+                        g.EditingControl.Text = typed.Item2
+                    Next
+                    g.CurrentCell = g(3, 4)
+                    Assert.Equal("0", CStr(g(3, 6).Value))
                     dlg.BtnHozon.PerformClick()
                 End Sub)
             Dim lines = IO.File.ReadAllLines(file, sjis)
             Assert.StartsWith("True,", lines(0))
             Assert.Equal("False,ISBN,120,150", lines(1))
+            Assert.Equal("False,副書名,150,0", lines(6))
             Assert.All(lines.Skip(1), Sub(l) Assert.StartsWith("False,", l))
 
             '全てチェック
