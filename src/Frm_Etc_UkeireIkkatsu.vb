@@ -264,7 +264,8 @@ Public Class Frm_Etc_UkeireIkkatsu
     Private Sub DgKoumoku_CellValidated(sender As Object, e As DataGridViewCellEventArgs) Handles DgKoumoku.CellValidated, DgKoumoku.CellEndEdit
         If e.ColumnIndex = 3 Then
             ' An empty or non-numeric new width becomes 0. MaxInputLength 3 keeps typed widths at
-            ' 999 or less. Mono raises CellValidated before it stores the edit, so CellEndEdit runs this too.
+            ' 999 or less. CellEndEdit runs this too, as Mono raises CellValidated before it stores
+            ' the edit.
             If IsNumeric(DgKoumoku.CurrentCell.Value) = False Then
                 DgKoumoku.CurrentCell.Value = 0
             End If

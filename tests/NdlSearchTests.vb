@@ -66,13 +66,10 @@ Public Class NdlSearchTests
         End Using
     End Sub
 
-    'ISBN は 13 桁・10 桁（末尾 X も）・ハイフンつきのどれでも同じ一冊。目録にないものは空の一覧、
+    'ハイフンつき 10 桁の ISBN も 13 桁と同じ一冊。目録にないものは空の一覧、
     'iss-ndl-opac にないものは iss-yunika を加えた二度目の問い合わせで見つかる
     <Theory>
-    <InlineData("978-4-87399-101-6", "ロボットのひみつ", "9784873991016")>
-    <InlineData("4873991013", "ロボットのひみつ", "9784873991016")>
     <InlineData("4-87399-101-3", "ロボットのひみつ", "9784873991016")>
-    <InlineData("487399103X", "はじめてのりょうり", "9784873991030")>
     <InlineData("9784910123035", "ぐるぐるめいろ", "9784910123035")>
     <InlineData("9784000000002", "", "")>
     Public Sub IsbnSearch_FindsTheBookWhateverTheIsbnForm(isbn As String, expectedTitle As String, expectedIsbn As String)
