@@ -28,15 +28,16 @@ Public Class Form7
             Dim X_Pageinf As String = ""
 
             Dim X_data As String = data(CInt(i))
-            ' Blank pieces are skipped, so fields are taken by order among the non-blank ones. For
-            ' example, "A``B``C" splits into A, "", B, "", C, giving title A, kana B, page C. A
+            ' Fields are split at "``" and taken by position, so "A`` ``C" gives title A, an
+            ' empty kana and page C. A blank piece keeps its place but sets nothing, and a
             ' fourth non-blank piece would overwrite the page.
-            Dim X_KugiriData() As String = X_data.Split("`"c)
+            Dim X_KugiriData() As String = Split(X_data, "``")
             Dim DataCnt As Integer = 0
             For r As Integer = 0 To X_KugiriData.Count - 1
                 Dim X_Data2 As String = ""
                 X_Data2 = X_KugiriData(r).ToString()
                 If X_Data2 Is Nothing OrElse X_Data2.ToString.Trim = "" Then
+                    DataCnt += 1
                     Continue For
                 End If
                 Select Case DataCnt

@@ -109,7 +109,7 @@ Partial Public Class frm_122_Syosi
         Dim Dummy As Long
         Dim i_Hantei As Integer
         i_Hantei = 0
-        If Me.tblDate.Rows(Me.Grid_Date.CurrentRowIndex).Item(0) <> "" Then
+        If Me.tblDate.Rows(Me.Grid_Date.CurrentRowIndex).Item(0) IsNot DBNull.Value AndAlso Me.tblDate.Rows(Me.Grid_Date.CurrentRowIndex).Item(0) <> "" Then
             Dim temp As String
             temp = Me.tblDate.Rows(Me.Grid_Date.CurrentRowIndex).Item(0)
             temp = Replace(temp, "-", "")
@@ -188,7 +188,7 @@ Partial Public Class frm_122_Syosi
                     If Len(S_Zei) > 0 Then
                         ' The tax-inclusive price is rounded down, using the percentage in S_Zei.
                         ' For example, 1234 at 8 gives Int(1332.72) = 1332.
-                        frm_12_Ukeire.frm_12_Ukeire_Instance.txt_Price.Text = CInt(Int(Me.tblDate.Rows(Me.Grid_Date.CurrentRowIndex).Item(7) * (1 + S_Zei / 100)))
+                        frm_12_Ukeire.frm_12_Ukeire_Instance.txt_Price.Text = CInt(Int(cost * (1 + S_Zei / 100)))
                     Else
                         frm_12_Ukeire.frm_12_Ukeire_Instance.txt_Price.Text = ""
                     End If
@@ -343,7 +343,7 @@ Partial Public Class frm_122_Syosi
                     If InStr(Label1.Text, 1) Then
                         frm_12_Ukeire.frm_12_Ukeire_Instance.txt_Tosyo.Text = s.Substring(0, 1)
                     ElseIf InStr(Label1.Text, 2) Then
-                        frm_12_Ukeire.frm_12_Ukeire_Instance.txt_Tosyo.Text = s.Substring(0, 2)
+                        frm_12_Ukeire.frm_12_Ukeire_Instance.txt_Tosyo.Text = Strings.Left(s, 2)
                     End If
 
                 End If
@@ -356,7 +356,7 @@ Partial Public Class frm_122_Syosi
                     If InStr(Label1.Text, 1) Then
                         frm_12_Ukeire.frm_12_Ukeire_Instance.txt_Tosyo.Text = s.Substring(0, 1)
                     ElseIf InStr(Label1.Text, 2) Then
-                        frm_12_Ukeire.frm_12_Ukeire_Instance.txt_Tosyo.Text = s.Substring(0, 2)
+                        frm_12_Ukeire.frm_12_Ukeire_Instance.txt_Tosyo.Text = Strings.Left(s, 2)
                     End If
 
                 End If

@@ -85,7 +85,8 @@ Public Class IntakeTests
     Public Sub LearningTopics_ZoomEditorRoundTrips()
         Dim ukeire = ShowIntake()
         Try
-            Dim two As String = "算数``サンスウ``12ﾍﾟｰｼﾞ``理科``リカ``3ﾍﾟｰｼﾞ``"
+            '2つ目はカナが空（閉じるで書いたときの「 ``」）
+            Dim two As String = "算数``サンスウ``12ﾍﾟｰｼﾞ``理科`` ``3ﾍﾟｰｼﾞ``"
             ukeire.txt_GaksyMatter.Text = two
             WithDialog(Of Form7)(Sub() ukeire.btn_GaksyMatter.PerformClick(),
                 Sub(zoom)
@@ -93,6 +94,7 @@ Public Class IntakeTests
                     Assert.Equal("txt_GaksyMatter", zoom.Txt_CtlName.Text)
                     Assert.Equal(3, g.Rows.Count)
                     Assert.Equal("理科", g.Rows(1).Cells(0).Value)
+                    Assert.Equal("", g.Rows(1).Cells(1).Value)
                     Assert.Equal("3ﾍﾟｰｼﾞ", g.Rows(1).Cells(2).Value)
 
                     '新しい行に3つ目を入れて閉じる
@@ -133,20 +135,30 @@ Public Class IntakeTests
         ukeire.Dispose()
     End Sub
 
-    '図書記号の無い書誌は、図書記号項目に従って資料名か著者名の読みの先頭1文字か2文字
+    '図書記号の無い書誌は、図書記号項目に従って資料名か著者名の読みの先頭1文字か2文字（読みが1文字ならその1文字）
     <Theory>
-    <InlineData("資料名1", "ネ")>
-    <InlineData("資料名2", "ネコ")>
-    <InlineData("著者名1", "ヤ")>
-    <InlineData("著者名2", "ヤマ")>
-    <InlineData("", "")>
-    Public Sub Copy_DerivesTheBookMarkFromTheReading(rule As String, tosyo As String)
-        Dim ukeire = CopyFromSearch("ねこのたび", Sub(dlg) dlg.Label1.Text = rule)
+    <InlineData("資料名1", "ネ", "")>
+    <InlineData("資料名2", "ネコ", "")>
+    <InlineData("著者名1", "ヤ", "")>
+    <InlineData("著者名2", "ヤマ", "")>
+    <InlineData("", "", "")>
+    <InlineData("資料名2", "ネ", "ネ")>
+    <InlineData("著者名2", "ヤ", "ヤ")>
+    Public Sub Copy_DerivesTheBookMarkFromTheReading(rule As String, tosyo As String, reading As String)
+        Dim ukeire = CopyFromSearch("ねこのたび",
+            Sub(dlg)
+                dlg.Label1.Text = rule
+                If reading <> "" Then
+                    Dim r As DataRow = dlg.tblDate.Rows(RowOf(dlg, "ねこのたび"))
+                    r("書名ふりがな") = reading
+                    r("著者名ふりがな") = reading
+                End If
+            End Sub)
         Assert.Equal(tosyo, ukeire.txt_Tosyo.Text)
         ukeire.Dispose()
     End Sub
 
-    '税込価格は本体価格×（1＋税率/100）の切り捨て、税率が無ければ空
+    '税込価格は本体価格（数字だけにしたもの）×（1＋税率/100）の切り捨て、税率が無ければ空
     <Theory>
     <InlineData("10", "1430")>
     <InlineData("", "")>
@@ -154,7 +166,7 @@ Public Class IntakeTests
         Dim saved As String = mdlComm.S_Zei
         Try
             mdlComm.S_Zei = zei
-            Dim ukeire = CopyFromSearch("ねこのたび", Nothing)
+            Dim ukeire = CopyFromSearch("ねこのたび", Sub(dlg) dlg.tblDate.Rows(RowOf(dlg, "ねこのたび"))("価格") = "1,300円")
             Assert.Equal("1300", ukeire.txt_Cost.Text)
             Assert.Equal(price, ukeire.txt_Price.Text)
             ukeire.Dispose()
