@@ -183,8 +183,9 @@ Public Class Frm_00_Main
 
                     ' ﾊﾞｯｸｱｯﾌﾟファイル回転
                     rtn = GetBackupDir()
-                    ' Any result but 0, including -1 on a read error and 2 for a chosen folder,
-                    ' rotates the files in the Backup folder under the startup path.
+                    ' 2 rotates the files in the chosen folder (Back_s). Any other result but 0,
+                    ' including -1 on a read error, rotates the Backup folder under the startup path.
+                    Dim strBkDir As String = If(rtn = 2, Back_s, Application.StartupPath + "\Backup")
                     If rtn = 0 Then
                         '常に起動ドライブ直下
                         'C:\Backup_SP6_5.bakを削除(存在しない場合処理なし)
@@ -209,25 +210,25 @@ Public Class Frm_00_Main
                         End If
                     Else
                         'Backup_SP6_5.bakを削除(存在しない場合処理なし)
-                        System.IO.File.Delete(Application.StartupPath + "\Backup\Backup_SP6_5.Bak")
-                        If Dir(Application.StartupPath + "\Backup\Backup_SP6_5.Bak") > "" Then
-                            System.IO.File.Delete(Application.StartupPath + "\Backup\Backup_SP6_5.Bak")
+                        System.IO.File.Delete(strBkDir + "\Backup_SP6_5.Bak")
+                        If Dir(strBkDir + "\Backup_SP6_5.Bak") > "" Then
+                            System.IO.File.Delete(strBkDir + "\Backup_SP6_5.Bak")
                         End If
-                        If Dir(Application.StartupPath + "\Backup\Backup_SP6_4.Bak") > "" Then
-                            System.IO.File.Move(Application.StartupPath + "\Backup\Backup_SP6_4.Bak", _
-                                                Application.StartupPath + "\Backup\Backup_SP6_5.Bak")
+                        If Dir(strBkDir + "\Backup_SP6_4.Bak") > "" Then
+                            System.IO.File.Move(strBkDir + "\Backup_SP6_4.Bak", _
+                                                strBkDir + "\Backup_SP6_5.Bak")
                         End If
-                        If Dir(Application.StartupPath + "\Backup\Backup_SP6_3.Bak") > "" Then
-                            System.IO.File.Move(Application.StartupPath + "\Backup\Backup_SP6_3.Bak", _
-                                                Application.StartupPath + "\Backup\Backup_SP6_4.Bak")
+                        If Dir(strBkDir + "\Backup_SP6_3.Bak") > "" Then
+                            System.IO.File.Move(strBkDir + "\Backup_SP6_3.Bak", _
+                                                strBkDir + "\Backup_SP6_4.Bak")
                         End If
-                        If Dir(Application.StartupPath + "\Backup\Backup_SP6_2.Bak") > "" Then
-                            System.IO.File.Move(Application.StartupPath + "\Backup\Backup_SP6_2.Bak", _
-                                                Application.StartupPath + "\Backup\Backup_SP6_3.Bak")
+                        If Dir(strBkDir + "\Backup_SP6_2.Bak") > "" Then
+                            System.IO.File.Move(strBkDir + "\Backup_SP6_2.Bak", _
+                                                strBkDir + "\Backup_SP6_3.Bak")
                         End If
-                        If Dir(Application.StartupPath + "\Backup\Backup_SP6.Bak") > "" Then
-                            System.IO.File.Move(Application.StartupPath + "\Backup\Backup_SP6.Bak", _
-                                                Application.StartupPath + "\Backup\Backup_SP6_2.Bak")
+                        If Dir(strBkDir + "\Backup_SP6.Bak") > "" Then
+                            System.IO.File.Move(strBkDir + "\Backup_SP6.Bak", _
+                                                strBkDir + "\Backup_SP6_2.Bak")
                         End If
                     End If
 
@@ -382,7 +383,7 @@ Public Class Frm_00_Main
 
     ''' <summary>
     ''' Backs up strDbName into strCreTNam in the folder that GetBackupDir picks. Returns False
-    ''' after showing the error.
+    ''' after showing the error. When the settings cannot be read it writes nothing and returns True.
     ''' </summary>
     Private Function DB_BKUP(ByVal strDbName As String, ByVal strCreTNam As String, ByVal strINIT As String) As Boolean
         '-------------------------------------------------------------------------------
@@ -423,11 +424,13 @@ Public Class Frm_00_Main
                                          MessageBoxButtons.OK)
                 End Try
             Case Else
-                ' strBkupPath stays empty here, and the target becomes "\" plus the file name.
+                ' The settings could not be read: nothing is written and, as the message says, the
+                ' exit goes on without a backup.
                 MessageBox.Show("指定されたバックアップ先がみつかりません。" & System.Environment.NewLine & _
                                     "自動バックアップを行わずに終了します。", _
                                     "バックアップエラー", _
                                      MessageBoxButtons.OK)
+                Return True
         End Select
 
         strCreTNam = strCreTNam

@@ -95,6 +95,28 @@ Public Module UiHelper
         If failure IsNot Nothing Then Throw New Exception("画面での確認に失敗", failure)
     End Sub
 
+    ''' <summary>
+    ''' メインデータベース（プログラムの SqlClient の代替で開く）で、値をパラメータ @p0, @p1, … にして SQL を実行する。
+    ''' テストの準備と後始末に使う
+    ''' </summary>
+    Public Sub ExecuteOnSchoolDb(ByVal sql As String, ByVal ParamArray values() As Object)
+        Dim asm = GetType(ClsDbs).Assembly
+        Dim cn As Object = Activator.CreateInstance(asm.GetType("System.Data.SqlClient.SqlConnection"))
+        Dim cm As Object = Activator.CreateInstance(asm.GetType("System.Data.SqlClient.SqlCommand"))
+        cn.ConnectionString = MC.Str.GetServerConnection()
+        cm.Connection = cn
+        cm.CommandText = sql
+        For i As Integer = 0 To values.Length - 1
+            cm.Parameters.AddWithValue("@p" & i, values(i))
+        Next
+        cn.Open()
+        Try
+            cm.ExecuteNonQuery()
+        Finally
+            cn.Close()
+        End Try
+    End Sub
+
     '検索結果の書名（並べ替えて | でつなぐ）
     Public Function Titles(dlg As frm_122_Syosi) As String
         Return String.Join("|", dlg.tblDate.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("書名"))).OrderBy(Function(s) s, StringComparer.Ordinal))

@@ -87,6 +87,28 @@ Public Class WelcomeTests
         Assert.Contains("未返却図書60sql", backup)
     End Sub
 
+    '自動バックアップ＝2（指定のフォルダ）：そのフォルダの古いファイルを回して書く。プログラムの Backup フォルダは触らない
+    <Fact>
+    Public Sub Exit_WithBackupToTheChosenFolder_RotatesThatFolder()
+        Dim chosen As String = Path.Combine(Application.StartupPath, "BackupChosen")
+        Dim dir As String = Path.Combine(Application.StartupPath, "Backup")
+        If Directory.Exists(chosen) Then Directory.Delete(chosen, True)
+        Directory.CreateDirectory(chosen)
+        File.WriteAllText(Path.Combine(chosen, "Backup_SP6.Bak"), "old")
+        File.WriteAllText(Path.Combine(dir, "Backup_SP6.Bak"), "startup")
+        ExecuteOnSchoolDb("UPDATE Ｔ＿基本情報 SET 自動バックアップ = 2, 自動バックアップ指定 = @p0", chosen)
+        Try
+            Dim texts = CloseProgram(DialogResult.Yes, DialogResult.Yes)
+
+            Assert.Equal(2, texts.Count)
+            Assert.Equal("old", File.ReadAllText(Path.Combine(chosen, "Backup_SP6_2.Bak")))
+            Assert.Contains("未返却図書60sql", File.ReadAllText(Path.Combine(chosen, "Backup_SP6.Bak")))
+            Assert.Equal("startup", File.ReadAllText(Path.Combine(dir, "Backup_SP6.Bak")))
+        Finally
+            ExecuteOnSchoolDb("UPDATE Ｔ＿基本情報 SET 自動バックアップ = 1, 自動バックアップ指定 = @p0", "C:\")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Exit_AnsweredNo_AsksOnceAndKeepsTheProgram()
         Dim container As Form = Nothing
