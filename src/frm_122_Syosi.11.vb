@@ -46,7 +46,7 @@ Partial Public Class frm_122_Syosi
             'ﾌｧｲﾙを開いて本当にﾉｯｸｽのものかチェック
             intFD = FreeFile()
             FileOpen(intFD, Mdbp, OpenMode.Input)
-            strLine = LineInput(intFD)
+            If Not EOF(intFD) Then strLine = LineInput(intFD)
             If strLine = "" Then                          '1行目が空行ならだめ！
                 MsgBox("Nocsのファイルではありません。", 16, "Nocs取り込みエラー")
                 FileClose(intFD)
@@ -232,8 +232,9 @@ Partial Public Class frm_122_Syosi
                         StatusBar1.Text = "[ " & intREC_CNT2 & " ] 件目　処理中 ..."
                         StatusBar1.Refresh()
                         ' String_001 is the key for every following tag line until the next 001
-                        ' line.
+                        ' line, and the title text starts again for the new record.
                         String_001 = WK_Data2
+                        String_txt = ""
                         '実処理
                         strSQL = "select * from MarcData where TRCMARCNO=?;"
                         Try
@@ -584,7 +585,7 @@ Partial Public Class frm_122_Syosi
     '文字を置換するルーチン
     '引数は被変換文字列、変換文字、入替文字
     Private Function ChrChng(ByVal Instring As String, ByVal Chchr As String, ByVal Chgchr As String)
-        ' Returns Nothing for an empty input. Each character equal to Chchr becomes Chgchr;
+        ' Returns "" for an empty input. Each character equal to Chchr becomes Chgchr;
         ' otherwise a comma becomes a space and a single quote is dropped. Example: ("a，b'c", "b",
         ' "B") gives "a Bc".
         Dim Li_Length As Long      '対象文字列の桁数
@@ -599,7 +600,7 @@ Partial Public Class frm_122_Syosi
 
         'WORKの標題・著者・内容をbyte数分ループ（先頭1文字目から始める）
         If Li_Length = 0 Then
-            Exit Function
+            Return ""
         End If
 
 

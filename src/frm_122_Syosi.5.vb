@@ -350,22 +350,22 @@ Partial Public Class frm_122_Syosi
                 Next
 
                 seq_item_table = New Dictionary(Of String, List(Of String))
-                curr_seqno = 999
+                curr_seqno = 1000
                 prev_key = "999"
 
                 For Each Item In TAGDAT_TBL2
                     key_name = Item.KEY
                     If prev_key <> key_name Then
                         prev_key = key_name
-                        curr_seqno = 999
+                        curr_seqno = 1000
 
                     End If
                     If Not seq_item_table.ContainsKey(key_name) Then
                         seq_item_table(key_name) = New List(Of String)
                     End If
                     ' A tag is recorded only when its SEQ is below the last one recorded for this
-                    ' key. curr_seqno restarts at 999 on each new key, so an entry whose SEQ is
-                    ' 999 is never recorded.
+                    ' key. curr_seqno restarts at 1000 on each new key, so the first entry of a
+                    ' group is always recorded, even one whose SEQ is 999 (not in the list).
                     If Integer.Parse(Item.SEQ) < curr_seqno Then
                         seq_item_table(key_name).Add(Item.TAG)
                         curr_seqno = Integer.Parse(Item.SEQ)
@@ -382,9 +382,7 @@ Partial Public Class frm_122_Syosi
                     Dim KOUHO As String
                     ' x1 advances in step with the For Each over Keys, and both enumerate the same
                     ' unchanged dictionary, so Item(x1) is this Key's entry. Value(0) is the first
-                    ' tag recorded for the group. If none of the group's lines passed the SEQ
-                    ' check, the list is empty and this throws, which ends in the error box and a
-                    ' False result.
+                    ' tag recorded for the group, which always has at least one.
                     KOUHO = seq_item_table.ToList().Item(x1).Value(0)
 
                     ' Iterates a copy because lines are removed from sTAGDAT_TBL inside the loop.

@@ -30,8 +30,8 @@ Partial Public Class frm_122_Syosi
         Try
             ' The shelf label is derived only while IN_図書記号1 is unset. TK picks the source and
             ' length: 資料名1 takes the first kana character of the title and 著者名2 the first two of
-            ' the author. A reading left with one character after quote removal makes Substring(0,
-            ' 2) throw, and the insert returns False.
+            ' the author. A reading left with one character after quote removal gives that one
+            ' character.
             If IsNull(IN_図書記号1) Then
                 Select Case TK
                     Case "資料名1"
@@ -51,7 +51,7 @@ Partial Public Class frm_122_Syosi
                             IN_図書記号1 = ""
                         Else
                             IN_資料名かな = IN_資料名かな.Replace("""", "")
-                            IN_図書記号1 = IN_資料名かな.Substring(0, 2)
+                            IN_図書記号1 = Strings.Left(IN_資料名かな, 2)
 
                             IN_請求番号1 += IN_図書記号1 + " "
                         End If
@@ -69,7 +69,7 @@ Partial Public Class frm_122_Syosi
                             IN_図書記号1 = ""
                         Else
                             IN_著者名かな = IN_著者名かな.Replace("""", "")
-                            IN_図書記号1 = IN_著者名かな.Substring(0, 2)
+                            IN_図書記号1 = Strings.Left(IN_著者名かな, 2)
 
                             IN_請求番号1 += IN_図書記号1 + " "
                         End If
@@ -346,7 +346,7 @@ Partial Public Class frm_122_Syosi
             Syousai_Insert = True
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
-            oConn.Close()
+            If oConn_book IsNot Nothing Then oConn_book.Close()
             Syousai_Insert = False
         End Try
     End Function

@@ -79,9 +79,8 @@ Partial Public Class frm_122_Syosi
         OpenFd.FilterIndex = 2
         OpenFd.Title = "TRCDダウンロードデータを指定してください。"
         OpenFd.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
-        ' The dialog result is not checked. Cancel leaves FileName empty, and the length test
-        ' below is what skips the import in that case.
-        OpenFd.ShowDialog()
+        ' Cancel ends the import here, before anything is read or shown.
+        If OpenFd.ShowDialog() <> DialogResult.OK Then Exit Sub
         If Len(OpenFd.FileName) > 0 Then
             ' Dir returns the bare file name when the file exists and "" otherwise; the import
             ' body further down runs only when this is non-empty.
@@ -129,6 +128,7 @@ Partial Public Class frm_122_Syosi
                     ' leaves the TRCD table and the register untouched.
                     MsgBox("ＴＲＣのファイル形式ではありません。", vbCritical, "TRC取り込みエラー")
                     FileClose(Filename1)
+                    Me.Cursor = Cursors.Arrow
                     Exit Sub
             End Select
             ' The file is closed after this one line and later reopened from the start, so the
@@ -248,6 +248,7 @@ Partial Public Class frm_122_Syosi
                     TRC_DBcom.CommandText = Sql
                     TRC_DBcon.Open()
                     TRC_DBrd = TRC_DBcom.ExecuteReader()
+                    Rs = TRC_DBrd
                     If TRC_DBrd.HasRows Then
                         Do While TRC_DBrd.Read()
                             ' i is still 0 from its declaration here and counts the mapping
@@ -465,6 +466,9 @@ Partial Public Class frm_122_Syosi
                     If TRC_DBcon IsNot Nothing Then
                         TRC_DBcon.Close()
                     End If
+                    MessageBox.Show("TRCDデータ取込み異常終了しました。", "TRCD", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Me.Cursor = Cursors.Arrow
+                    Exit Sub
                 Finally
                     If TRC_DBcon IsNot Nothing Then
                         TRC_DBcon.Close()
@@ -545,6 +549,9 @@ Partial Public Class frm_122_Syosi
                     If TRC_DBcon IsNot Nothing Then
                         TRC_DBcon.Close()
                     End If
+                    MessageBox.Show("TRCDデータ取込み異常終了しました。", "TRCD", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Me.Cursor = Cursors.Arrow
+                    Exit Sub
                 Finally
                     If TRC_DBcon IsNot Nothing Then
                         TRC_DBcon.Close()
@@ -618,7 +625,7 @@ Partial Public Class frm_122_Syosi
                 StatusBar1.Refresh()
                 JPTR = 0
                 Dim DB_cnt As Integer = 0
-                Do While Not EOF(1)
+                Do While Not EOF(Filename1)
                     Line = ""
                     TestStr1 = ""
                     Line = LineInput(Filename1)
@@ -699,8 +706,8 @@ Partial Public Class frm_122_Syosi
                             If ST_Moji_Code = 2 Or ST_Moji_Code = 3 Then
                                 TestStr1 = Mid(Line, 10)
                             Else
-                                TestStr1 = Mid(Line, 12, Len(Line) - 11)
-                                TestStr1 = Trim(Strings.Left(TestStr1, Len(TestStr1) - 1))
+                                TestStr1 = Mid(Line, 12)
+                                TestStr1 = Trim(Strings.Left(TestStr1, Math.Max(Len(TestStr1) - 1, 0)))
                             End If
                             WritText = DBNull.Value
                             TstSV = DBNull.Value
@@ -2151,8 +2158,8 @@ Partial Public Class frm_122_Syosi
                 FileClose(Filename1)
             End If
         End If
-        ' This also runs when the dialog was cancelled or Dir found no file, so the list is
-        ' rebuilt and the completion message shown in those cases too.
+        ' This also runs when Dir found no file, so the list is rebuilt and the completion
+        ' message shown in that case too.
         Try
             CreateDG_MeiboList()
             ' When the first list build gives no rows, the second builder is tried.

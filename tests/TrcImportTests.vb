@@ -70,10 +70,10 @@ Public Class TrcImportTests
             End Sub)
     End Sub
 
-    '１行目がＴＲＣの見出しでないファイルはメッセージだけで何も変えず、キャンセルでは何も取り込まない
+    '１行目がＴＲＣの見出しでないファイルはメッセージだけで何も変えず、キャンセルでは何も取り込まず何も表示しない
     <Theory>
     <InlineData("trc_badheader.dat", "ＴＲＣのファイル形式ではありません。")>
-    <InlineData(Nothing, "TRCDデータ取込みを終了しました。")>
+    <InlineData(Nothing, Nothing)>
     Public Sub MarcData_WrongFileOrCancel_LeavesTrcdAsItWas(ByVal ファイル名 As String, ByVal 表示 As String)
         WithTrcSearch("rad_TRC",
             Sub(dlg)
@@ -82,7 +82,7 @@ Public Class TrcImportTests
                 Dim メッセージ = 取り込む(dlg, ファイル名)
                 dlg.rad_TRC.PerformClick()
 
-                Assert.Equal({表示}, メッセージ)
+                Assert.Equal(If(表示 Is Nothing, New String() {}, {表示}), メッセージ)
                 Assert.NotEmpty(前)
                 Assert.Equal(前, 一覧(dlg, 確認列))
             End Sub)
@@ -99,6 +99,26 @@ Public Class TrcImportTests
                 Assert.Equal({"ねだんみてい|あさひ書房 ゆうひ販売||小学低学年 X",
                               "ねだんふめい|あさひ書房||一般"}, 一覧(dlg, {"書名", "出版社", "価格", "利用対象"}))
             End Sub)
+    End Sub
+
+    'HD の形式：データは 12 文字目から行末の 1 文字前まで、11 文字以下の短い行は空の値。
+    '図書記号項目が資料名2 でも、書名ふりがなが 1 文字の書誌はそのまま登録される
+    <Theory>
+    <InlineData("資料名1")>
+    <InlineData("資料名2")>
+    Public Sub MarcData_HdLayoutWithAShortLineAndAOneCharacterReading(ByVal 図書記号項目 As String)
+        ExecuteOnSchoolDb("UPDATE Ｔ＿基本情報 SET 図書記号項目 = @p0", 図書記号項目)
+        Try
+            WithTrcSearch("rad_TRC",
+                Sub(dlg)
+                    Dim メッセージ = 取り込む(dlg, "trc_hd.dat")
+
+                    Assert.Equal({"TRCDデータ取込みを終了しました。"}, メッセージ)
+                    Assert.Equal({"ねこのほん|ﾈ"}, 一覧(dlg, {"書名", "書名ふりがな"}))
+                End Sub)
+        Finally
+            ExecuteOnSchoolDb("UPDATE Ｔ＿基本情報 SET 図書記号項目 = @p0", "資料名1")
+        End Try
     End Sub
 
     ''' <summary>
