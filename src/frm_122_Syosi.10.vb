@@ -66,7 +66,7 @@ Partial Public Class frm_122_Syosi
         objOpenFile.Title = "TRCDダウンロードデータを指定してください。"
         objOpenFile.InitialDirectory = System.Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
 
-        objOpenFile.ShowDialog()
+        If objOpenFile.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         Try
             If Len(objOpenFile.FileName) > 0 Then
@@ -99,6 +99,8 @@ Partial Public Class frm_122_Syosi
                     Case Else
                         MsgBox("ＴＲＣＤのファイル形式ではありません。", MsgBoxStyle.Critical, "TRCD取り込みエラー")
                         FileClose(ReadID)
+                        Me.Cursor = Cursors.Arrow
+                        Exit Sub
                 End Select
                 FileClose(ReadID)
 
@@ -135,6 +137,7 @@ Partial Public Class frm_122_Syosi
 myReaderClose:
                     Catch ex As Exception
                         If Not cn Is Nothing Then cn.Close()
+                        Throw
                     Finally
                         If Not cn Is Nothing Then cn.Close()
                     End Try
@@ -154,6 +157,7 @@ myReaderClose:
                         myReader = MyCommand.ExecuteReader()
                     Catch ex As Exception
                         If Not cn Is Nothing Then cn.Close()
+                        Throw
                     Finally
                         If Not cn Is Nothing Then cn.Close()
                     End Try
@@ -172,7 +176,7 @@ myReaderClose:
                     StatusBar1.Text = "[ " & strFileBack & " ] を読み込み中..."
                     StatusBar1.Refresh()
                     lngPointer = 0
-                    Do Until EOF(1)
+                    Do Until EOF(ReadID)
                         strLine = ""
                         strTag = ""
                         strLine = LineInput(ReadID)
@@ -276,8 +280,8 @@ myReaderClose:
                                 If intGYOSU = 2 Then
                                     strTag = Mid(strLine, 10)
                                 Else
-                                    strTag = Mid(strLine, 12, Len(strLine) - 11)
-                                    strTag = Trim(Strings.Left(strTag, Len(strTag) - 1)) '就実用
+                                    strTag = Mid(strLine, 12)
+                                    strTag = Trim(Strings.Left(strTag, Math.Max(Len(strTag) - 1, 0))) '就実用
                                 End If
                                 varValue = DBNull.Value
                                 varValue_sav = DBNull.Value
@@ -484,8 +488,9 @@ ExitSelect:
                                                 TRCD_DAT(PointFlg).TRCD_Name = "出版年"
 
                                         End Select
+                                        strSQL = ""
                                         If TRCD_DAT(PointFlg).TRCD_Type Like "数値型*" Then
-                                            strSQL = "UPDATE Trcd SET " & TRCD_DAT(PointFlg).TRCD_Name & "=" & IIf(IsDBNull(Trim(varValue_sav)), "NULL", Trim(varValue_sav)) & " "
+                                            strSQL = "UPDATE Trcd SET " & TRCD_DAT(PointFlg).TRCD_Name & "=" & If(IsDBNull(varValue_sav), "NULL", Trim(varValue_sav)) & " "
                                             strSQL = strSQL & "WHERE ID = " & lngPointer
                                             MyCommand.Parameters.Clear()
                                         Else
@@ -501,9 +506,10 @@ ExitSelect:
                                         MyCommand.CommandText = strSQL
 
                                         cn.Open()
-                                        MyCommand.ExecuteNonQuery()
+                                        If strSQL <> "" Then MyCommand.ExecuteNonQuery()
                                     Catch ex As Exception
                                         If Not cn Is Nothing Then cn.Close()
+                                        MessageBox.Show(ex.ToString)
                                     Finally
                                         If Not cn Is Nothing Then cn.Close()
                                     End Try
@@ -593,7 +599,7 @@ ExitSelect:
                                             cn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0; " & "Data Source=" & Application.StartupPath & "\BOOKDATA\TrcDB.mdb"
 
                                             '2つ以上あればそろえる
-                                            strSQL = "UPDATE Trcd SET " & "出版年" & "=? "
+                                            strSQL = "UPDATE Trcd SET " & "受入日" & "=? "
                                             strSQL = strSQL & "WHERE ID = " & lngPointer - 1
                                             MyCommand.Parameters.Clear()
                                             MyCommand.Parameters.AddWithValue("?", Trim(受入日sav))
@@ -694,6 +700,8 @@ ExitSelect:
             StatusBar1.Text = ""
             StatusBar1.Refresh()
             FileClose(ReadID)
+            Me.Cursor = Cursors.Arrow
+            MessageBox.Show("TRCDデータ取込み異常終了しました。", "TRCD", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 
     End Sub

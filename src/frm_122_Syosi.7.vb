@@ -41,7 +41,7 @@ Partial Public Class frm_122_Syosi
         ofDialog.Title = "TRCDダウンロードデータを指定してください。"
         'ダイアログを表示する
         ofDialog.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
-        ofDialog.ShowDialog()
+        If ofDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         TTYPE = 0
         Tag_Count = 0
@@ -102,6 +102,7 @@ Partial Public Class frm_122_Syosi
                     Case Else
                         MsgBox("ＴＲＣのファイル形式ではありません。", MsgBoxStyle.Critical, "TRC取り込みエラー")
                         FileClose(filNumb)
+                        Me.Cursor = System.Windows.Forms.Cursors.Arrow
                         Exit Sub
                 End Select
                 FileClose(filNumb)
@@ -138,6 +139,7 @@ Partial Public Class frm_122_Syosi
                         End If
                     Catch ex As Exception
                         cnn.Close()
+                        Throw
                     Finally
                         cnn.Close()
                     End Try
@@ -160,6 +162,7 @@ Partial Public Class frm_122_Syosi
 
                     Catch ex As Exception
                         cnn.Close()
+                        Throw
                     Finally
                         cnn.Close()
                     End Try
@@ -183,7 +186,7 @@ Partial Public Class frm_122_Syosi
                     Dim Rec_Count As Long = 0
                     Dim ssName As String
                     Dim ssValue As String
-                    While Not EOF(1)
+                    While Not EOF(filNumb)
                         ssName = ""
                         ssValue = ""
                         linedata = ""
@@ -249,8 +252,8 @@ Partial Public Class frm_122_Syosi
                                 ssValue = Mid(linedata, 10)
                             Else
 
-                                ssValue = Mid(linedata, 12, Len(linedata) - 11)
-                                ssValue = Trim(Strings.Left(ssValue, Len(ssValue) - 1))  '"￥"の削除
+                                ssValue = Mid(linedata, 12)
+                                ssValue = Trim(Strings.Left(ssValue, Math.Max(Len(ssValue) - 1, 0)))  '"￥"の削除
                             End If
                             FldItem = System.DBNull.Value
                             FldInsDat = System.DBNull.Value
@@ -336,6 +339,7 @@ establish1:
                                         If Strings.Left(linedata, 6) = "669E00" Then
 
                                             ssValue = Trim(StrConv(ssValue, vbNarrow))
+                                            clsName = ""
                                             strSelect = "SELECT * FROM Ｔ＿ジャンル Where PK=?"
                                             Try
                                                 With cnn
@@ -479,7 +483,7 @@ establish1:
                                 cm.Parameters.Clear()
                                 If TRCD_DAT(ix).TRCD_Type Like "数値型*" Then
                                     strSQL = "UPDATE Trcd SET " & TRCD_DAT(ix).TRCD_Name & "=" _
-                                             & IIf(IsDBNull(Trim(FldItem)), "NULL", Trim(FldItem)) & " "
+                                             & If(IsDBNull(FldItem), "NULL", Trim(FldItem)) & " "
                                     strSQL = strSQL & "WHERE ID = " & Rec_Count
 
                                 Else
@@ -497,9 +501,10 @@ establish1:
                                     .CommandText = strSQL
                                 End With
                                 cnn.Open()
-                                cm.ExecuteNonQuery()
+                                If i < dNMax And strSQL <> "" Then cm.ExecuteNonQuery()
                             Catch ex As Exception
                                 cnn.Close()
+                                MessageBox.Show(ex.ToString)
                             Finally
                                 cnn.Close()
                             End Try
@@ -830,6 +835,8 @@ FSTR1CONT:
             StatusBar1.Text = ""
             StatusBar1.Refresh()
             FileClose(filNumb)
+            Me.Cursor = System.Windows.Forms.Cursors.Arrow
+            MessageBox.Show("TRCDデータ取込み異常終了しました。", "TRCD", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
 
