@@ -95,6 +95,8 @@ Partial Public Class frm_122_Syosi
             CreateTable()
         End If
 
+        '該当データなし・エラーのときは下で False にする
+        CreateDG_MeiboList_NAC = True
         Try
 
             sqlcon.ConnectionString = MC.Str.BookDataConnection()

@@ -125,7 +125,7 @@ Partial Public Class frm_122_Syosi
                 arr_Data(14) = "dcndl:partInformation"
                 arr_Data(15) = "dcndl:seriesTitle/rdf:Description/rdf:value"
                 arr_Data(16) = "dcndl:seriesTitle/rdf:Description/dcndl:transcription"
-                arr_Data(17) = "dcterms:identifier"
+                arr_Data(17) = "dcterms:identifier[@rdf:datatype='http://ndl.go.jp/dcndl/terms/ISBN']"
                 ' This is a late-bound COM object, so VBScript.RegExp must be registered on the
                 ' machine and late binding allowed.
                 Dim objRegEx = CreateObject("VBScript.RegExp")
@@ -338,8 +338,8 @@ Partial Public Class frm_122_Syosi
                         If Not IsNull(strAPIURL) Then
                             Dim wk1 As String
                             wk1 = strAPIURL.Replace(vbCrLf, "、")
-                            ' Several identifiers are joined by line breaks, turned into 、 and
-                            ' split, so only the last one is used.
+                            ' Only ISBN identifiers are selected. Several are joined by line breaks,
+                            ' turned into 、 and split, so only the last one is used.
                             arrValue = Split(wk1, "、")
                             Dim intIndex As Integer
                             intIndex = UBound(arrValue)
@@ -361,6 +361,7 @@ Partial Public Class frm_122_Syosi
                 Call tblDate.Rows.Add(strQuery, txt_BookNamea, txt_BookName_Y, txt_Authora, txt_Author_Y, txt_Publisha, txt_Year, txt_Cost, txt_Seriesa, txt_Page, txt_Bunrui, txt_Kigou, txt_Matter, txt_Content, txt_Size, txt_Kansatu, txt_Chyuki, txt_Series_Y) ' 追記した行
                 ' The new row is marked Unchanged, so GetChanges does not report it as Added.
                 tblDate.AcceptChanges() ' 追記
+                JPNBookSearch_BookData2 = True
 
                 ' The fields that the steps above append to are cleared, so the next lookup does
                 ' not carry over text from this one.

@@ -357,6 +357,7 @@ Partial Public Class frm_122_Syosi
             ' Marks the new row Unchanged, so it does not show up as an added row in RowState or
             ' GetChanges.
             tblDate.AcceptChanges()
+            JPNBookSearch_BookData2_ = True
 
             ' Cases 8, 9 and 14 append to these fields and several other cases assign only
             ' conditionally. Without this reset, values from one book would carry into the next

@@ -176,7 +176,7 @@ Partial Public Class frm_122_Syosi
             ' Jet returns.
             strSQL = strSQL & " ORDER BY Trcd.ID"
         ElseIf rad_NAC.Checked = True Then
-            strSQL = strSQL & "GROUP BY MarcData.ID,MarcData.書名ふりがな ,MarcData.書名, MarcData.著者名, MarcData.著者名ふりがな, MarcData.出版社, MarcData.出版年, MarcData.価格, MarcData.叢書名等, MarcData.頁数, MarcData.分類記号, MarcData.別置記号, MarcData.件名, MarcData.内容紹介, MarcData.判型, Trcd.巻冊記号, Trcd.付記事項, MarcData.ISBN,MarcData.叢書名等かな, MarcData.登録番号, MarcData.TRCMARCNO, MarcData.図書記号 " & vbCrLf
+            strSQL = strSQL & "GROUP BY MarcData.ID,MarcData.書名ふりがな ,MarcData.書名, MarcData.著者名, MarcData.著者名ふりがな, MarcData.出版社, MarcData.出版年, MarcData.価格, MarcData.叢書名等, MarcData.頁数, MarcData.分類記号, MarcData.別置記号, MarcData.件名, MarcData.内容紹介, MarcData.判型, MarcData.巻冊記号, MarcData.付記事項, MarcData.ISBN,MarcData.叢書名等かな, MarcData.登録番号, MarcData.TRCMARCNO, MarcData.図書記号 " & vbCrLf
 
         End If
         'データクリア
@@ -602,7 +602,7 @@ Partial Public Class frm_122_Syosi
             If DR.HasRows = True Then
                 Do Until DR.Read = False
                     ' Only the 18 shared columns are filled; any further columns stay DBNull.
-                    tblDate.Rows.Add(DR("ISBN"), CStr(DR("書名")), DR("書名ふりがな"), DR("著者名"), DR("著者名ふりがな"), DR("出版社"), DR("出版年"), DR("価格"), DR("叢書名等"), DR("頁数"), DR("分類記号"), DR("別置記号"), DR("件名"), DR("内容"), DR("判型"), DR("巻冊記号"), DR("付記事項"), DR("叢書名等かな"))
+                    tblDate.Rows.Add(DR("ISBN"), CStr(NZC(DR("書名"), "")), DR("書名ふりがな"), DR("著者名"), DR("著者名ふりがな"), DR("出版社"), DR("出版年"), DR("価格"), DR("叢書名等"), DR("頁数"), DR("分類記号"), DR("別置記号"), DR("件名"), DR("内容"), DR("判型"), DR("巻冊記号"), DR("付記事項"), DR("叢書名等かな"))
 
                     tblDate.AcceptChanges()
                 Loop
@@ -668,8 +668,8 @@ Partial Public Class frm_122_Syosi
                 End Select
 
             End If
-        ElseIf rad_TRC.Checked = True Or rad_TRCUTF8.Checked = True Then
-            ' No ISBN condition is built for NAC, so the ISBN box is ignored for that source.
+        Else
+            ' The other sources compare the box text, hyphens included, with LIKE, as Kensaku does.
             If txt_No.TextLength > 0 Then
                 SEQL = "WHERE ISBN Like '" & Replace(No, "'", "''") & "'"
             End If

@@ -74,7 +74,7 @@ Partial Public Class frm_122_Syosi
                 Tmp_Target = txt_BookName.Text
             End If
             If Tmp_FullData <> "" Then
-                Tmp_FullData = Tmp_FullData + " AND " + "rft.title=" & Tmp_Target
+                Tmp_FullData = Tmp_FullData + "&rft.title=" & Tmp_Target
             Else
                 Tmp_FullData = "rft.title=" & Tmp_Target
             End If
@@ -314,7 +314,7 @@ Partial Public Class frm_122_Syosi
                                                                                     txt_Page = txt_Page.Replace(".", "")
                                                                                     txt_Page = txt_Page.Replace(" ", "")
 
-                                                                                    txt_Size = StrConv(buff(1), vbNarrow)
+                                                                                    If UBound(buff) > 0 Then txt_Size = StrConv(buff(1), vbNarrow)
                                                                                     i = 1
                                                                                     Exit While
                                                                             End Select
@@ -337,15 +337,14 @@ Partial Public Class frm_122_Syosi
                                                                     Case "extent"    '大きさ
                                                                         ' Expects "pages ; size": "254 p. ; 19 cm" gives
                                                                         ' pages "254p" and size "19 cm". Without " ; "
-                                                                        ' buff(1) is out of range and the Catch at 353
-                                                                        ' blanks the item.
+                                                                        ' only the pages are taken.
                                                                         buff = Split(reader_2.ReadString, " ; ")
 
                                                                         txt_Page = StrConv(buff(0), vbNarrow)
                                                                         txt_Page = txt_Page.Replace(".", "")
                                                                         txt_Page = txt_Page.Replace(" ", "")
 
-                                                                        txt_Size = StrConv(buff(1), vbNarrow)
+                                                                        If UBound(buff) > 0 Then txt_Size = StrConv(buff(1), vbNarrow)
                                                                     Case "abstract"  '内容
                                                                         Dim tmp_abstract As String
                                                                         tmp_abstract = reader_2.ReadString
@@ -361,6 +360,7 @@ Partial Public Class frm_122_Syosi
                                                         End While
                                                     End Using
                                                 Catch ex As Exception
+                                                    Cnt_Link = 9  '詳細を取得できない書誌は対象外とする
                                                     txt_Author_Y = ""
                                                     txt_Matter = ""
                                                     txt_Cost = DBNull.Value
@@ -447,7 +447,7 @@ Partial Public Class frm_122_Syosi
                                                 Dim tmp_identifier As String, i_Length As Integer
                                                 tmp_identifier = StrConv(reader_1.ReadString, vbNarrow)
                                                 tmp_identifier = Replace(tmp_identifier, "-", "")
-                                                If IsNumeric(tmp_identifier) Then
+                                                If IsNumeric(UCase(tmp_identifier).TrimEnd("X"c)) Then
                                                     i_Length = Len(tmp_identifier)
                                                     ' Hyphens are already gone, so an ISBN-10 drops its
                                                     ' check digit and an ISBN-13 drops its 3-digit

@@ -81,7 +81,7 @@ Public Class frm_Z9_Version
         Dim sOsBuildNumber As String = CStr(RegKey.GetValue("OsBuildNumber"))
         ' Builds from 22000 up read OsName and OsDisplayVersion; lower builds read
         ' WindowsProductName and WindowsVersion.
-        If sOsBuildNumber < "22000" Then
+        If Val(sOsBuildNumber) < 22000 Then
             'Windows 10以前用
             txt_OS_Name.Text _
                 = CStr(RegKey.GetValue("WindowsProductName"))

@@ -55,10 +55,11 @@ Public Class DOMNode
     ''' 位置指定に合うノードを文書順に返す。MSXML と同じく、接頭辞は名前空間 URI ではなく文書中の
     ''' 接頭辞そのものと突き合わせ、接頭辞のない名前は既定名前空間（接頭辞なし）の要素に当たる。
     ''' 例：dcterms:subject/@rdf:resource → *[name()='dcterms:subject']/@*[name()='rdf:resource']
+    ''' 条件の中の '…' の文字列はそのまま残す。
     ''' </summary>
     Public Function SelectNodes(ByVal path As String) As List(Of DOMNode)
-        Dim xpath As String = Regex.Replace(path, "(@?)([^\W\d][\w.\-]*(:[\w.\-]+)?)",
-                                            Function(m) m.Groups(1).Value & "*[name()='" & m.Groups(2).Value & "']")
+        Dim xpath As String = Regex.Replace(path, "'[^']*'|(@?)([^\W\d][\w.\-]*(:[\w.\-]+)?)",
+                                            Function(m) If(m.Value.StartsWith("'"), m.Value, m.Groups(1).Value & "*[name()='" & m.Groups(2).Value & "']"))
         Return node.SelectNodes(xpath).Cast(Of XmlNode)().Select(Function(n) New DOMNode(n)).ToList()
     End Function
 
