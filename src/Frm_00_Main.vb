@@ -93,7 +93,7 @@ Public Class Frm_00_Main
 
     End Sub
 
-    Private Sub Lb_12_Click(sender As Object, e As EventArgs) Handles Lbl_12.Click
+    Private Sub Lbl_12_Click(sender As Object, e As EventArgs) Handles Lbl_12.Click
 
 		Cursor = Cursors.WaitCursor
 

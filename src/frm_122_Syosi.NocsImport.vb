@@ -648,7 +648,7 @@ Partial Public Class frm_122_Syosi
         rad_click()
     End Sub
 
-    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles but_Tooli.Click
+    Private Sub but_Tooli_Click(sender As System.Object, e As System.EventArgs) Handles but_Tooli.Click
         Dim FRM As New frm_Tooli
         FRM.ShowDialog()
     End Sub

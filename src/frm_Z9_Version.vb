@@ -138,7 +138,7 @@ Public Class frm_Z9_Version
     End Sub
 
 
-    Private Sub txt_MS_Support_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles txt_SP_URL.LinkClicked
+    Private Sub txt_SP_URL_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles txt_SP_URL.LinkClicked
         txt_SP_URL.LinkVisited = True
         '既定のブラウザを開く
         System.Diagnostics.Process.Start("http://www.vendor.example")
