@@ -93,7 +93,7 @@ Public Class Form7
         Dim StrLenB As Long
         Dim Cnt As Long
         Dim Wkstr As String
-        Dim RoadAddress As String
+        Dim strOut As String
 
         StrLenB = Len(Instring)
         Try
@@ -102,26 +102,26 @@ Public Class Form7
                 Exit Function
             End If
 
-            RoadAddress = ""
+            strOut = ""
             Wkstr = ""
             For Cnt = 1 To StrLenB
                 Wkstr = Mid(Instring, CInt(Cnt), 1)
 
                 If Wkstr = Chchr Then
-                    RoadAddress = RoadAddress & Chgchr
+                    strOut = strOut & Chgchr
                 Else
                     Select Case StrConv(Wkstr, VbStrConv.Narrow, 0)
                         Case ","
-                            RoadAddress = RoadAddress & " "
+                            strOut = strOut & " "
                         Case "'"
-                            RoadAddress = RoadAddress & ""
+                            strOut = strOut & ""
                         Case Else
-                            RoadAddress = RoadAddress & Wkstr
+                            strOut = strOut & Wkstr
                     End Select
                 End If
             Next Cnt
 
-            ChrChng = RoadAddress
+            ChrChng = strOut
 
             Exit Function
 

@@ -106,7 +106,7 @@ Partial Public Class frm_122_Syosi
         ' leaves it waiting.
         Me.Cursor = Cursors.WaitCursor
 
-        Dim Dummy As Long
+        Dim lngBody As Long
         Dim i_Hantei As Integer
         i_Hantei = 0
         If Me.tblDate.Rows(Me.Grid_Date.CurrentRowIndex).Item(0) IsNot DBNull.Value AndAlso Me.tblDate.Rows(Me.Grid_Date.CurrentRowIndex).Item(0) <> "" Then
@@ -445,18 +445,18 @@ Partial Public Class frm_122_Syosi
         ElseIf rad_Syosi.Checked = True Then
             frm_12_Ukeire.frm_12_Ukeire_Instance.chkMarc = 1
         End If
-        Dummy = 0
+        lngBody = 0
         If CDbl(FLG_TOUROKU.Text) = 1 Then
             ' Converting to Long fails on any non-numeric text in the code field. FLG_TOUROKU is 1
             ' only when this code was copied from a non-zero catalogue value just above.
-            Dummy = frm_12_Ukeire.frm_12_Ukeire_Instance.txt_Code.Text
+            lngBody = frm_12_Ukeire.frm_12_Ukeire_Instance.txt_Code.Text
             ' All three settings at zero means no check digit is configured, so the code stays
             ' editable and is registered as typed.
             If Weight1 = 0 And Modulus1 = 0 And Flg1 = 0 Then
                 frm_12_Ukeire.frm_12_Ukeire_Instance.txt_Code.Enabled = True
             Else
 
-                ' The length is taken from the text, not from Dummy, so leading zeros count
+                ' The length is taken from the text, not from lngBody, so leading zeros count
                 ' towards the 9-digit limit. A 10-digit or longer code is registered without a
                 ' check digit.
                 If Len(frm_12_Ukeire.frm_12_Ukeire_Instance.txt_Code.Text) > 9 Then
@@ -467,18 +467,18 @@ Partial Public Class frm_122_Syosi
                     ' Weight1 selects one of three weight tables. Any other value leaves i_Hantei
                     ' at 0, so "0" is appended.
                     If Weight1 = 1 Then
-                        i_Hantei = getCheckDigit(Dummy, ColWeight, Modulus1, Flg1)
+                        i_Hantei = getCheckDigit(lngBody, ColWeight, Modulus1, Flg1)
                     ElseIf Weight1 = 2 Then
-                        i_Hantei = getCheckDigit(Dummy, ColWeight2, Modulus1, Flg1)
+                        i_Hantei = getCheckDigit(lngBody, ColWeight2, Modulus1, Flg1)
                     ElseIf Weight1 = 3 Then
-                        i_Hantei = getCheckDigit(Dummy, ColWeight3, Modulus1, Flg1)
+                        i_Hantei = getCheckDigit(lngBody, ColWeight3, Modulus1, Flg1)
                     End If
 
                     ' Only the first character of the getCheckDigit result is appended, so a
                     ' two-digit result such as 10 adds just "1". The body comes from the Long in
-                    ' Dummy, so leading zeros are dropped: a code of "001234" with digit 5 becomes
+                    ' lngBody, so leading zeros are dropped: a code of "001234" with digit 5 becomes
                     ' "12345".
-                    frm_12_Ukeire.frm_12_Ukeire_Instance.txt_Code.Text = Dummy & CLng(Mid(i_Hantei, 1, 1))
+                    frm_12_Ukeire.frm_12_Ukeire_Instance.txt_Code.Text = lngBody & CLng(Mid(i_Hantei, 1, 1))
                     ' The field is locked so the body and its check digit cannot be edited apart.
                     frm_12_Ukeire.frm_12_Ukeire_Instance.txt_Code.Enabled = False
                 End If

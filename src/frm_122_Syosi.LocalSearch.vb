@@ -276,19 +276,19 @@ Partial Public Class frm_122_Syosi
 
         Dim yomi_KensakuMei As String = ""
         Dim Kensaku1 As String = ""
-        Dim Shozou_F As String = ""
+        Dim yomi_Chosha As String = ""
         Dim Chosha As String = ""
 
         Dim No As String = txt_No.Text
         Dim IsbnNo As String = ""
-        Dim KimatuDate1 As String = ""
-        Dim KimatuDate2 As String = ""
-        Dim KimatuDate3 As String = ""
-        Dim KimatuD1 As String
-        Dim KimatuD2 As String
-        Dim KimatuD3 As String
+        Dim IsbnJoken1 As String = ""
+        Dim IsbnJoken2 As String = ""
+        Dim IsbnJoken3 As String = ""
+        Dim IsbnPart1 As String
+        Dim IsbnPart2 As String
+        Dim IsbnPart3 As String
         Dim yomi_Kensaku As String = ""
-        Dim Riyou As String = ""
+        Dim Sosyo As String = ""
 
         'ISBN　検索条件
         If rad_Syosi.Checked = True Then
@@ -322,45 +322,45 @@ Partial Public Class frm_122_Syosi
                 ' removed again, not by the length the user typed.
                 Select Case IsbnNo.Length
                     Case 9
-                        KimatuD1 = IsbnNo.Substring(0, 1)
-                        KimatuD2 = IsbnNo.Substring(1, 6)
+                        IsbnPart1 = IsbnNo.Substring(0, 1)
+                        IsbnPart2 = IsbnNo.Substring(1, 6)
                         ' The nine characters are split 1-6-2, so "406123456" gives "4-061234-56".
-                        KimatuD3 = IsbnNo.Substring(7, 2)
-                        No = KimatuD1 & "-" & KimatuD2 & "-" & KimatuD3
+                        IsbnPart3 = IsbnNo.Substring(7, 2)
+                        No = IsbnPart1 & "-" & IsbnPart2 & "-" & IsbnPart3
                         ' Four question marks before and two after make the pattern 17 characters
                         ' long. That is the length of a hyphenated 13-digit form such as
                         ' "978-4-061234-56-7".
-                        KimatuDate1 = "????" & No & "??"
-                        KimatuDate1 = "ISBN " & MC.Str.ConvWhereCondition(KimatuDate1, Nothing, Nothing)
+                        IsbnJoken1 = "????" & No & "??"
+                        IsbnJoken1 = "ISBN " & MC.Str.ConvWhereCondition(IsbnJoken1, Nothing, Nothing)
 
-                        SEQL = "WHERE " & KimatuDate1
+                        SEQL = "WHERE " & IsbnJoken1
 
                     Case 10
                         No = No.Substring(0, 9)
 
                         ' Only the first nine characters of IsbnNo are used, so the tenth does not
                         ' change the pattern.
-                        KimatuD1 = IsbnNo.Substring(0, 1)
-                        KimatuD2 = IsbnNo.Substring(1, 6)
-                        KimatuD3 = IsbnNo.Substring(7, 2)
-                        No = KimatuD1 & "-" & KimatuD2 & "-" & KimatuD3
-                        KimatuDate2 = "????" & No & "??"
-                        KimatuDate2 = "ISBN " & MC.Str.ConvWhereCondition(KimatuDate2, Nothing, Nothing)
+                        IsbnPart1 = IsbnNo.Substring(0, 1)
+                        IsbnPart2 = IsbnNo.Substring(1, 6)
+                        IsbnPart3 = IsbnNo.Substring(7, 2)
+                        No = IsbnPart1 & "-" & IsbnPart2 & "-" & IsbnPart3
+                        IsbnJoken2 = "????" & No & "??"
+                        IsbnJoken2 = "ISBN " & MC.Str.ConvWhereCondition(IsbnJoken2, Nothing, Nothing)
 
-                        SEQL = "WHERE " & KimatuDate2
+                        SEQL = "WHERE " & IsbnJoken2
 
                     Case 13
                         ' Thirteen characters are split 3-1-6-2-1, so "9784061234567" gives
                         ' "978-4-061234-56-7", which is compared for equality. Single quotes are
                         ' doubled so the value stays inside the SQL literal.
-                        KimatuD1 = IsbnNo.Substring(0, 3)
-                        KimatuD2 = IsbnNo.Substring(3, 1)
-                        KimatuD3 = IsbnNo.Substring(4, 6)
-                        Dim KimatuD4 As String = IsbnNo.Substring(10, 2)
-                        Dim KimatuD5 As String = IsbnNo.Substring(12, 1)
-                        IsbnNo = KimatuD1 & "-" & KimatuD2 & "-" & KimatuD3 & "-" & KimatuD4 & "-" & KimatuD5
-                        KimatuDate3 = IsbnNo
-                        SEQL = "WHERE ISBN='" & Replace(KimatuDate3, "'", "''") & "' "
+                        IsbnPart1 = IsbnNo.Substring(0, 3)
+                        IsbnPart2 = IsbnNo.Substring(3, 1)
+                        IsbnPart3 = IsbnNo.Substring(4, 6)
+                        Dim IsbnPart4 As String = IsbnNo.Substring(10, 2)
+                        Dim IsbnPart5 As String = IsbnNo.Substring(12, 1)
+                        IsbnNo = IsbnPart1 & "-" & IsbnPart2 & "-" & IsbnPart3 & "-" & IsbnPart4 & "-" & IsbnPart5
+                        IsbnJoken3 = IsbnNo
+                        SEQL = "WHERE ISBN='" & Replace(IsbnJoken3, "'", "''") & "' "
 
                     Case Else
                         ' Any other length is compared exactly as it stands after hyphen removal.
@@ -421,12 +421,12 @@ Partial Public Class frm_122_Syosi
         '叢書名　検索条件
         If Len(txt_Series.Text) > 0 Then
             If RadioButton5.Checked = True Then
-                Riyou = txt_Series.Text & "%"
-                TSQL = "叢書名等 " & MC.Str.ConvWhereCondition(Riyou, Nothing, Nothing)
+                Sosyo = txt_Series.Text & "%"
+                TSQL = "叢書名等 " & MC.Str.ConvWhereCondition(Sosyo, Nothing, Nothing)
 
             Else
-                Riyou = "%" & txt_Series.Text & "%"
-                TSQL = "叢書名等 " & MC.Str.ConvWhereCondition(Riyou, Nothing, Nothing)
+                Sosyo = "%" & txt_Series.Text & "%"
+                TSQL = "叢書名等 " & MC.Str.ConvWhereCondition(Sosyo, Nothing, Nothing)
 
             End If
             If SEQL <> "" Then
@@ -457,12 +457,12 @@ Partial Public Class frm_122_Syosi
         '著者ふりがな　検索条件
         If Len(txt_YomiAuthor.Text) > 0 Then
             If RadioButton9.Checked = True Then
-                Shozou_F = txt_YomiAuthor.Text & "%"
-                TSQL = "著者名ふりがな " & MC.Str.ConvWhereCondition(Shozou_F, Nothing, Nothing)
+                yomi_Chosha = txt_YomiAuthor.Text & "%"
+                TSQL = "著者名ふりがな " & MC.Str.ConvWhereCondition(yomi_Chosha, Nothing, Nothing)
 
             Else
-                Shozou_F = "%" & txt_YomiAuthor.Text & "%"
-                TSQL = "著者名ふりがな " & MC.Str.ConvWhereCondition(Shozou_F, Nothing, Nothing)
+                yomi_Chosha = "%" & txt_YomiAuthor.Text & "%"
+                TSQL = "著者名ふりがな " & MC.Str.ConvWhereCondition(yomi_Chosha, Nothing, Nothing)
 
             End If
 
@@ -634,16 +634,16 @@ Partial Public Class frm_122_Syosi
 
         Dim yomi_KensakuMei As String = ""
         Dim Kensaku1 As String = ""
-        Dim Shozou_F As String = ""
+        Dim yomi_Chosha As String = ""
         Dim Chosha As String = ""
         Dim No As String = txt_No.Text
         Dim IsbnNo As String = ""
-        Dim KimatuDate1 As String = ""
-        Dim KimatuDate2 As String = ""
-        Dim KimatuDate3 As String = ""
+        Dim IsbnJoken1 As String = ""
+        Dim IsbnJoken2 As String = ""
+        Dim IsbnJoken3 As String = ""
 
         Dim yomi_Kensaku As String = ""
-        Dim Riyou As String = ""
+        Dim Sosyo As String = ""
 
         'ISBN　検索条件
         If rad_Syosi.Checked = True Then
@@ -652,17 +652,17 @@ Partial Public Class frm_122_Syosi
             If txt_No.TextLength > 0 Then
                 Select Case No.Length
                     Case 9
-                        KimatuDate1 = No
-                        KimatuDate1 = "ISBN " & MC.Str.ConvWhereCondition(KimatuDate1, Nothing, Nothing)
-                        SEQL = "WHERE " & KimatuDate1
+                        IsbnJoken1 = No
+                        IsbnJoken1 = "ISBN " & MC.Str.ConvWhereCondition(IsbnJoken1, Nothing, Nothing)
+                        SEQL = "WHERE " & IsbnJoken1
                     Case 10
                         No = No.Substring(0, 9)
-                        KimatuDate2 = No
-                        KimatuDate2 = "ISBN " & MC.Str.ConvWhereCondition(KimatuDate2, Nothing, Nothing)
-                        SEQL = "WHERE " & KimatuDate2
+                        IsbnJoken2 = No
+                        IsbnJoken2 = "ISBN " & MC.Str.ConvWhereCondition(IsbnJoken2, Nothing, Nothing)
+                        SEQL = "WHERE " & IsbnJoken2
                     Case 13
-                        KimatuDate3 = No
-                        SEQL = "WHERE ISBN='" & Replace(KimatuDate3, "'", "''") & "' "
+                        IsbnJoken3 = No
+                        SEQL = "WHERE ISBN='" & Replace(IsbnJoken3, "'", "''") & "' "
                     Case Else
                         SEQL = "WHERE ISBN ='" & Replace(No, "'", "''") & "' "
                 End Select
@@ -715,12 +715,12 @@ Partial Public Class frm_122_Syosi
         '叢書名　検索条件
         If Len(txt_Series.Text) > 0 Then
             If RadioButton5.Checked = True Then
-                Riyou = txt_Series.Text & "%"
-                TSQL = "叢書名等 " & MC.Str.ConvWhereCondition(Riyou, Nothing, Nothing)
+                Sosyo = txt_Series.Text & "%"
+                TSQL = "叢書名等 " & MC.Str.ConvWhereCondition(Sosyo, Nothing, Nothing)
 
             Else
-                Riyou = "%" & txt_Series.Text & "%"
-                TSQL = "叢書名等 " & MC.Str.ConvWhereCondition(Riyou, Nothing, Nothing)
+                Sosyo = "%" & txt_Series.Text & "%"
+                TSQL = "叢書名等 " & MC.Str.ConvWhereCondition(Sosyo, Nothing, Nothing)
 
             End If
             If SEQL <> "" Then
@@ -752,12 +752,12 @@ Partial Public Class frm_122_Syosi
         '著者ふりがな　検索条件
         If Len(txt_YomiAuthor.Text) > 0 Then
             If RadioButton9.Checked = True Then
-                Shozou_F = txt_YomiAuthor.Text & "%"
-                TSQL = "著者名ふりがな " & MC.Str.ConvWhereCondition(Shozou_F, Nothing, Nothing)
+                yomi_Chosha = txt_YomiAuthor.Text & "%"
+                TSQL = "著者名ふりがな " & MC.Str.ConvWhereCondition(yomi_Chosha, Nothing, Nothing)
 
             Else
-                Shozou_F = "%" & txt_YomiAuthor.Text & "%"
-                TSQL = "著者名ふりがな " & MC.Str.ConvWhereCondition(Shozou_F, Nothing, Nothing)
+                yomi_Chosha = "%" & txt_YomiAuthor.Text & "%"
+                TSQL = "著者名ふりがな " & MC.Str.ConvWhereCondition(yomi_Chosha, Nothing, Nothing)
 
             End If
 

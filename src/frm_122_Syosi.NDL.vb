@@ -207,14 +207,14 @@ Partial Public Class frm_122_Syosi
                                             tmp_text = StrConv((reader_1.ReadString), vbNarrow)
                                             buff = Split(tmp_text, "/")
                                             Dim n_tmp As String = buff(4)
-                                            Dim tmp_length = Split(n_tmp, "-")
+                                            Dim tmp_parts = Split(n_tmp, "-")
                                             ' The id is the fifth slash-separated part of the
                                             ' link: ".../books/<id>" splits into "https:", "",
                                             ' host, "books", id. The two characters at positions 9
                                             ' and 10 of its first hyphen-separated part must be
                                             ' digits, otherwise CInt throws outside the inner Try
                                             ' and the outer Catch ends the whole search.
-                                            Dim yy As Integer = CInt(Mid(tmp_length(0), 9, 2))
+                                            Dim yy As Integer = CInt(Mid(tmp_parts(0), 9, 2))
                                             Dim f_length As Integer = 0
                                             ' Only a link passing this marks the item with
                                             ' Cnt_Link = 1 and fetches its RDF record; an item

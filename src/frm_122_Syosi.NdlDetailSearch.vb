@@ -185,7 +185,7 @@ Partial Public Class frm_122_Syosi
         Dim x As Integer = 0
         Dim y As Integer = 0
         Dim str As String = ""
-        Dim str_BookName As Integer = 0
+        Dim i_Length As Integer = 0
         Dim buff As String = ""
         Dim buffKey As String = ""
         Dim buffRadio As String = ""
@@ -232,7 +232,7 @@ Partial Public Class frm_122_Syosi
         Dim intLeftFrom As Integer
         Dim arrStr As Object
         Dim xmlDom As New System.Xml.XmlDocument()
-        Dim MyReader As Object
+        Dim arr_Extent As Object
         Dim sb As System.Text.StringBuilder
         Dim control_num As String = ""
         Dim cnt As Integer = 0
@@ -487,11 +487,11 @@ Partial Public Class frm_122_Syosi
                                         End If
                                     Case "extent"
                                         '@ページ数＋サイズ のような記録なので、数値とサイズに分割
-                                        MyReader = Split(xmlReader.ReadString(), " ; ")
-                                        txt_Page = Microsoft.VisualBasic.StrConv(MyReader(0), VbStrConv.Narrow)
+                                        arr_Extent = Split(xmlReader.ReadString(), " ; ")
+                                        txt_Page = Microsoft.VisualBasic.StrConv(arr_Extent(0), VbStrConv.Narrow)
                                         txt_Page = txt_Page.Replace(".", "")
                                         txt_Page = txt_Page.Replace(" ", "")
-                                        If UBound(MyReader) > 0 Then txt_Size = Microsoft.VisualBasic.StrConv(MyReader(1), VbStrConv.Narrow)
+                                        If UBound(arr_Extent) > 0 Then txt_Size = Microsoft.VisualBasic.StrConv(arr_Extent(1), VbStrConv.Narrow)
 
                                     Case "identifier"
                                         'ISBN
@@ -507,12 +507,12 @@ Partial Public Class frm_122_Syosi
                                             End If
 
                                             If IsNumeric(buff) Then
-                                                str_BookName = Len(buff)
+                                                i_Length = Len(buff)
                                                 ' Only bodies starting with 9 (the 13-digit form) or
                                                 ' 4 are converted. Other numeric identifiers are
                                                 ' skipped.
                                                 If (buff.Substring(0, 1) = 9) Or (buff.Substring(0, 1) = 4) Then
-                                                    If IsNumeric(Mid(buff, 1, (str_BookName - 1))) = True Then
+                                                    If IsNumeric(Mid(buff, 1, (i_Length - 1))) = True Then
                                                         buff = Replace(buff, "-", "")
                                                         If buff.Length = 9 Then
                                                             txt_ISBN = ISBN_13(buff)

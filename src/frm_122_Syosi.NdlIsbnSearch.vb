@@ -145,7 +145,7 @@ Partial Public Class frm_122_Syosi
 
                     strAPIURL = ""
 
-                    For Each Ptrn In arrValue
+                    For Each oNode In arrValue
                         If Len(strAPIURL) > 0 Then
                             ' Only when the whole text so far is exactly the NDC conversion notice
                             ' is no line break added, so the next value is joined straight onto
@@ -160,7 +160,7 @@ Partial Public Class frm_122_Syosi
                         flagContinue = True
 
                         With objRegEx
-                            qRegEx = .Execute(Ptrn.Text)
+                            qRegEx = .Execute(oNode.Text)
                             If qRegEx.Count > 0 Then
                                 ' A value that matches the class-URI pattern is never appended as
                                 ' raw text. It adds its notation only for i = 6 with ndc9 or i = 7
@@ -176,7 +176,7 @@ Partial Public Class frm_122_Syosi
                         End With
 
                         If flagContinue = True Then
-                            strAPIURL = strAPIURL & Ptrn.Text
+                            strAPIURL = strAPIURL & oNode.Text
                         End If
                     Next
 

@@ -251,8 +251,8 @@ Partial Public Class frm_122_Syosi
 
         Dim TAGDAT_Buff As String
         Dim TAG_IDX As String = ""
-        Dim sOUT_TREE_VAL As String
-        Dim sOUT_Karaa_VAL As String
+        Dim sOUT_SEQ_VAL As String
+        Dim sOUT_KEY_VAL As String
 
 
         Try
@@ -266,12 +266,12 @@ Partial Public Class frm_122_Syosi
             iTAG_IDX = iTAG_IDX + 1
 
             Buff_TAG010 = Strings.Left(sIn_Text, 6)
-            sOUT_Karaa_VAL = 999
-            sOUT_TREE_VAL = 999
+            sOUT_KEY_VAL = 999
+            sOUT_SEQ_VAL = 999
 
             ' The group is the two characters at positions 7-8 of the raw tag line, zero-padded to
             ' three digits, e.g. "251A0102..." gives "002".
-            sOUT_Karaa_VAL = Strings.Right("000" & Strings.Mid(sIn_Text, 7, 2), 3)
+            sOUT_KEY_VAL = Strings.Right("000" & Strings.Mid(sIn_Text, 7, 2), 3)
 
             Dim Tag_Len As String
             For i = 0 To sTAG_SRTNo.Count - 1
@@ -288,14 +288,14 @@ Partial Public Class frm_122_Syosi
                         ' The rank is the index of the first matching priority entry. Unmatched
                         ' tags keep 999 and sort after every matched one. Indexes from 1000 upward
                         ' keep only their last three digits, so 1000 sorts as "000".
-                        sOUT_TREE_VAL = Strings.Right("000" & i.ToString, 3)
+                        sOUT_SEQ_VAL = Strings.Right("000" & i.ToString, 3)
                         Exit For
                     End If
                 End If
             Next
 
             '並び順番号 & 数字3ケタ + TAGNO + タグ文言
-            TAGDAT_Buff = sOUT_Karaa_VAL & sOUT_TREE_VAL & Text_WK_Delimiter & _
+            TAGDAT_Buff = sOUT_KEY_VAL & sOUT_SEQ_VAL & Text_WK_Delimiter & _
                           Buff_TAG010 & Text_WK_Delimiter & _
                           sSFormat
 

@@ -23,7 +23,7 @@ Partial Public Class frm_122_Syosi
         'Context: tblTRCD,Ｔ＿TRCD取込ﾕｰﾃｨﾘﾃｨ→TrcDB.mdb
         '
         Dim objOpenFile As New OpenFileDialog
-        Dim strBackupFile As String
+        Dim strfilename As String
         Dim strFileBack As String
         Dim strSQL As String = ""
         Dim ReadID As Long
@@ -31,11 +31,11 @@ Partial Public Class frm_122_Syosi
         Dim StrCheck As String
         Dim lngPointer As Long
         Dim lngCount As Long
-        Dim intGYOSU As Integer
+        Dim ST_Moji_Code As Integer
         Dim intCount_ank As Integer
         Dim 分類記号マーク As String = ""
-        Dim PointFlg As Long
-        Dim brd As Integer
+        Dim ix As Long
+        Dim intMaxID As Integer
         Dim markTag As String
 
         Dim strTag As String
@@ -71,7 +71,7 @@ Partial Public Class frm_122_Syosi
         Try
             If Len(objOpenFile.FileName) > 0 Then
 
-                strBackupFile = Dir(objOpenFile.FileName)
+                strfilename = Dir(objOpenFile.FileName)
 
                 Me.Refresh()
 
@@ -91,11 +91,11 @@ Partial Public Class frm_122_Syosi
 
                 Select Case Mid(strLine, 1, 2)
                     Case "HD"
-                        intGYOSU = 0
+                        ST_Moji_Code = 0
                     Case "HT"
-                        intGYOSU = 1
+                        ST_Moji_Code = 1
                     Case "##"
-                        intGYOSU = 2
+                        ST_Moji_Code = 2
                     Case Else
                         MsgBox("ＴＲＣＤのファイル形式ではありません。", MsgBoxStyle.Critical, "TRCD取り込みエラー")
                         FileClose(ReadID)
@@ -104,7 +104,7 @@ Partial Public Class frm_122_Syosi
                 End Select
                 FileClose(ReadID)
 
-                If Len(strBackupFile) > 0 Then
+                If Len(strfilename) > 0 Then
 
                     Dim cn As New OleDb.OleDbConnection
                     Dim MyCommand As New OleDb.OleDbCommand
@@ -181,7 +181,7 @@ myReaderClose:
                         strTag = ""
                         strLine = LineInput(ReadID)
                         strLine = Trim(strLine)
-                        If intGYOSU = 2 Then
+                        If ST_Moji_Code = 2 Then
                             StrCheck = Strings.Left(strLine, 6)
                         Else
                             StrCheck = Strings.Left(strLine, 6)
@@ -217,8 +217,8 @@ myReaderClose:
                                         myReader.Read()
                                         If myReader.Item("IDの最大") Is System.DBNull.Value Then
                                         Else
-                                            brd = myReader.Item("IDの最大")
-                                            lngPointer = brd
+                                            intMaxID = myReader.Item("IDの最大")
+                                            lngPointer = intMaxID
                                         End If
                                     Else
                                     End If
@@ -253,7 +253,7 @@ myReaderClose:
                                 strSelectSQL &= "IIf(IsNull([登録番号]),'',[登録番号]) AS 登録番号1, " & vbCrLf
                                 strSelectSQL &= "IIf(IsNull([受入日]),'',[受入日]) AS 受入日1 " & vbCrLf
                                 strSelectSQL &= "FROM Trcd " & vbCrLf
-                                strSelectSQL &= "WHERE Trcd.ID = " & brd
+                                strSelectSQL &= "WHERE Trcd.ID = " & intMaxID
 
 
                                 Try
@@ -277,7 +277,7 @@ myReaderClose:
 
                                 lngPointer += 1
                             Else
-                                If intGYOSU = 2 Then
+                                If ST_Moji_Code = 2 Then
                                     strTag = Mid(strLine, 10)
                                 Else
                                     strTag = Mid(strLine, 12)
@@ -286,13 +286,13 @@ myReaderClose:
                                 varValue = DBNull.Value
                                 varValue_sav = DBNull.Value
                                 markTag = ""
-                                PointFlg = 0 : lngCount = 0
+                                ix = 0 : lngCount = 0
 
                                 Do
                                     lngParaCount = 1 'タグのスタート位置は常に１
                                     Do While lngParaCount < Len(TRCD_DAT(lngCount).TRCD_Tag)
                                         If Mid(TRCD_DAT(lngCount).TRCD_Tag, lngParaCount, 6) = StrCheck Then
-                                            PointFlg = lngCount
+                                            ix = lngCount
                                             GoTo ExitFor
                                         End If
                                         lngParaCount += 7
@@ -302,11 +302,11 @@ myReaderClose:
 ExitFor:
                                 If lngCount < 21 Then   'TRCD_DATに該当するタグが存在する時
 
-                                    StatusBar1.Text = "[ " & CStr(lngPointer) & " ] 件目  [ " & TRCD_DAT(PointFlg).TRCD_Name & " ] 処理中 ..."
+                                    StatusBar1.Text = "[ " & CStr(lngPointer) & " ] 件目  [ " & TRCD_DAT(ix).TRCD_Name & " ] 処理中 ..."
                                     StatusBar1.Refresh()
 
-                                    markTag = Mid(TRCD_DAT(PointFlg).TRCD_Tag, lngParaCount, 6) 'マークタグの格納
-                                    Select Case TRCD_DAT(PointFlg).TRCD_Name
+                                    markTag = Mid(TRCD_DAT(ix).TRCD_Tag, lngParaCount, 6) 'マークタグの格納
+                                    Select Case TRCD_DAT(ix).TRCD_Name
 
                                         Case "著者名"
                                             varValue = 著者名マーク & " " & ChrChng(ChrChng(ChrChng(ChrChng(strTag, "〕", ""), "〔", ""), "／", " "), "∥", "／")
@@ -430,12 +430,12 @@ ExitFor:
 ExitSelect:
 
 
-                                    Select Case TRCD_DAT(PointFlg).TRCD_Type
+                                    Select Case TRCD_DAT(ix).TRCD_Type
                                         Case "ﾃｷｽﾄ型"
                                             If IsDBNull(varValue) Then
                                                 varValue = ""
                                             End If
-                                            Select Case TRCD_DAT(PointFlg).TRCD_Item
+                                            Select Case TRCD_DAT(ix).TRCD_Item
                                                 Case 0      '数値
                                                     varValue = varValue
                                                 Case 1      '英数記号
@@ -474,28 +474,28 @@ ExitSelect:
                                     Try
                                         cn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0; " & "Data Source=" & Application.StartupPath & "\BOOKDATA" & "\TrcDB.mdb"
 
-                                        Select Case TRCD_DAT(PointFlg).TRCD_Name
+                                        Select Case TRCD_DAT(ix).TRCD_Name
                                             Case "書名ｶﾅ"
-                                                TRCD_DAT(PointFlg).TRCD_Name = "書名ふりがな"
+                                                TRCD_DAT(ix).TRCD_Name = "書名ふりがな"
 
                                             Case "著者名ｶﾅ"
-                                                TRCD_DAT(PointFlg).TRCD_Name = "著者名ふりがな"
+                                                TRCD_DAT(ix).TRCD_Name = "著者名ふりがな"
 
                                             Case "叢書名等ｶﾅ"
-                                                TRCD_DAT(PointFlg).TRCD_Name = "叢書名等かな"
+                                                TRCD_DAT(ix).TRCD_Name = "叢書名等かな"
 
                                             Case "版年"
-                                                TRCD_DAT(PointFlg).TRCD_Name = "出版年"
+                                                TRCD_DAT(ix).TRCD_Name = "出版年"
 
                                         End Select
                                         strSQL = ""
-                                        If TRCD_DAT(PointFlg).TRCD_Type Like "数値型*" Then
-                                            strSQL = "UPDATE Trcd SET " & TRCD_DAT(PointFlg).TRCD_Name & "=" & If(IsDBNull(varValue_sav), "NULL", Trim(varValue_sav)) & " "
+                                        If TRCD_DAT(ix).TRCD_Type Like "数値型*" Then
+                                            strSQL = "UPDATE Trcd SET " & TRCD_DAT(ix).TRCD_Name & "=" & If(IsDBNull(varValue_sav), "NULL", Trim(varValue_sav)) & " "
                                             strSQL = strSQL & "WHERE ID = " & lngPointer
                                             MyCommand.Parameters.Clear()
                                         Else
                                             If IsNull(varValue_sav) = False Then
-                                                strSQL = "UPDATE Trcd SET " & TRCD_DAT(PointFlg).TRCD_Name & "=? "
+                                                strSQL = "UPDATE Trcd SET " & TRCD_DAT(ix).TRCD_Name & "=? "
                                                 strSQL = strSQL & "WHERE ID = " & lngPointer
                                                 MyCommand.Parameters.Clear()
                                                 MyCommand.Parameters.AddWithValue("?", Trim(varValue_sav))

@@ -31,7 +31,7 @@ Partial Public Class frm_122_Syosi
         Dim Wdat As String
         Dim clsName As String
 
-        Dim ifProg As Integer
+        Dim ST_Moji_Code As Integer
 
         ofDialog.Filter = _
             "datファイル(*.dat)|*.dat|すべてのファイル(*.*)|*.*"
@@ -89,16 +89,16 @@ Partial Public Class frm_122_Syosi
                 linedata = LineInput(filNumb)
                 st_code = Mid(linedata, 1, 2)
 
-                ifProg = 0
+                ST_Moji_Code = 0
                 Select Case st_code
                     Case Is = "HD"
-                        ifProg = 0
+                        ST_Moji_Code = 0
                     Case Is = "HT"
-                        ifProg = 1
+                        ST_Moji_Code = 1
                     Case Is = "##"
-                        ifProg = 2
+                        ST_Moji_Code = 2
                     Case Is = "**"
-                        ifProg = 3
+                        ST_Moji_Code = 3
                     Case Else
                         MsgBox("ＴＲＣのファイル形式ではありません。", MsgBoxStyle.Critical, "TRC取り込みエラー")
                         FileClose(filNumb)
@@ -193,7 +193,7 @@ Partial Public Class frm_122_Syosi
                         linedata = LineInput(filNumb)
                         linedata = Trim(linedata)
 
-                        If ifProg = 2 Then
+                        If ST_Moji_Code = 2 Then
                             code = Strings.Left(linedata, 6)
                         Else
                             code = Strings.Left(linedata, 6)
@@ -248,7 +248,7 @@ Partial Public Class frm_122_Syosi
 
                             TNo = 0
 
-                            If ifProg = 2 Or ifProg = 3 Then
+                            If ST_Moji_Code = 2 Or ST_Moji_Code = 3 Then
                                 ssValue = Mid(linedata, 10)
                             Else
 

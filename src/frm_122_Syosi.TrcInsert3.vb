@@ -15,7 +15,7 @@ Partial Public Class frm_122_Syosi
     Private Sub TRC_INSERT3()
         Dim i As Long
         Dim Pos As Long
-        Dim Filename1 As Long
+        Dim filNumb As Long
         Dim StrMarcNo_Cnt As Integer
         Dim StrBaitai_Cnt As Integer
         Dim StrBunrui_Cnt As Integer
@@ -47,7 +47,7 @@ Partial Public Class frm_122_Syosi
         Dim ST_Moji_Code As Integer
         Dim tBuf As String = ""
         Dim PATHMEI As String
-        Dim Dt3 As String
+        Dim strfilename As String
         Dim Line As String
         Dim TstTag As String
         Dim TestStr1 As String
@@ -84,7 +84,7 @@ Partial Public Class frm_122_Syosi
         If Len(OpenFd.FileName) > 0 Then
             ' Dir returns the bare file name when the file exists and "" otherwise; the import
             ' body further down runs only when this is non-empty.
-            Dt3 = Dir(OpenFd.FileName)
+            strfilename = Dir(OpenFd.FileName)
             Me.Refresh()
             StatusBar1.Text = "[ " & OpenFd.FileName & " ] を読み込みを準備中..."
             StatusBar1.Refresh()
@@ -107,10 +107,10 @@ Partial Public Class frm_122_Syosi
             End If
             Me.Cursor = Cursors.WaitCursor
             ' The same file number is used again when the copy is reopened for the main pass,
-            ' so Filename1 must not change in between.
-            Filename1 = FreeFile()
-            FileOpen(Filename1, PATHMEI, OpenMode.Input)
-            Line = LineInput(Filename1)
+            ' so filNumb must not change in between.
+            filNumb = FreeFile()
+            FileOpen(filNumb, PATHMEI, OpenMode.Input)
+            Line = LineInput(filNumb)
             ' Only the first two characters of the first line are checked: HD gives 0, HT
             ' gives 1, ## gives 2 and ** gives 3. ST_Moji_Code later chooses where the data
             ' part of a line starts.
@@ -127,69 +127,69 @@ Partial Public Class frm_122_Syosi
                     ' Any other start is rejected before the database work, so a wrong file
                     ' leaves the TRCD table and the register untouched.
                     MsgBox("ＴＲＣのファイル形式ではありません。", vbCritical, "TRC取り込みエラー")
-                    FileClose(Filename1)
+                    FileClose(filNumb)
                     Me.Cursor = Cursors.Arrow
                     Exit Sub
             End Select
             ' The file is closed after this one line and later reopened from the start, so the
             ' main loop sees the first header line again.
-            FileClose(Filename1)
-            If Len(Dt3) > 0 Then
+            FileClose(filNumb)
+            If Len(strfilename) > 0 Then
                 Dim TRC_DBcon As New OleDb.OleDbConnection
                 Dim TRC_DBcom As New OleDb.OleDbCommand
                 Dim TRC_DBrd As OleDb.OleDbDataReader
                 Dim Sql As String
                 Dim _arr As New ArrayList
                 Dim MARCNO_ICH As List(Of String) = New List(Of String)
-                Dim MARCNO_ICHiran As Integer = 0
+                Dim MARCNO_OverWrite As Integer = 0
                 Dim TAKEI_ICH As List(Of String) = New List(Of String)
-                Dim TAKEI_ICHiran As Integer = 0
+                Dim TAKEI_OverWrite As Integer = 0
                 Dim BUNRUI_ICH As List(Of String) = New List(Of String)
-                Dim BUNRUI_ICHiran As Integer = 0
+                Dim BUNRUI_OverWrite As Integer = 0
                 Dim FUKI_ICH As List(Of String) = New List(Of String)
-                Dim FUKI_ICHiran As Integer = 0
+                Dim FUKI_OverWrite As Integer = 0
                 Dim HANKEI_ICH As List(Of String) = New List(Of String)
-                Dim HANKEI_ICHiran As Integer = 0
+                Dim HANKEI_OverWrite As Integer = 0
                 Dim KAKAKU_ICH As List(Of String) = New List(Of String)
-                Dim KAKAKU_ICHiran As Integer = 0
+                Dim KAKAKU_OverWrite As Integer = 0
                 Dim HANNEN_ICH As List(Of String) = New List(Of String)
-                Dim HANNEN_ICHiran As Integer = 0
+                Dim HANNEN_OverWrite As Integer = 0
                 Dim PAGE_ICH As List(Of String) = New List(Of String)
-                Dim PAGE_ICHiran As Integer = 0
+                Dim PAGE_OverWrite As Integer = 0
                 Dim SYUP_ICH As List(Of String) = New List(Of String)
-                Dim SYUP_ICHiran As Integer = 0
+                Dim SYUP_OverWrite As Integer = 0
                 Dim TOSYO_ICH As List(Of String) = New List(Of String)
-                Dim TOSYO_ICHiran As Integer = 0
+                Dim TOSYO_OverWrite As Integer = 0
                 Dim BET_ICH As List(Of String) = New List(Of String)
-                Dim BET_ICHiran As Integer = 0
+                Dim BET_OverWrite As Integer = 0
                 Dim KANSA_ICH As List(Of String) = New List(Of String)
-                Dim KANSA_ICHiran As Integer = 0
+                Dim KANSA_OverWrite As Integer = 0
                 Dim RIYO_ICH As List(Of String) = New List(Of String)
-                Dim RIYO_ICHiran As Integer = 0
+                Dim RIYO_OverWrite As Integer = 0
                 Dim KENM_ICH As List(Of String) = New List(Of String)
-                Dim KENM_ICHiran As Integer = 0
+                Dim KENM_OverWrite As Integer = 0
                 Dim FKSYO_ICH As List(Of String) = New List(Of String)
-                Dim FKSYO_ICHiran As Integer = 0
+                Dim FKSYO_OverWrite As Integer = 0
                 Dim FKSYOKANA_ICH As List(Of String) = New List(Of String)
-                Dim FKSYOKANA_ICHiran As Integer = 0
+                Dim FKSYOKANA_OverWrite As Integer = 0
                 Dim SYOMEI_ICH As List(Of String) = New List(Of String)
-                Dim SYOMEI_ICHiran As Integer = 0
+                Dim SYOMEI_OverWrite As Integer = 0
                 Dim SYOMEIKANA_ICH As List(Of String) = New List(Of String)
-                Dim SYOMEIKANA_ICHiran As Integer = 0
+                Dim SYOMEIKANA_OverWrite As Integer = 0
                 Dim TYOSYA_ICH As List(Of String) = New List(Of String)
-                Dim TYOSYA_ICHiran As Integer = 0
+                Dim TYOSYA_OverWrite As Integer = 0
                 Dim TYOSYAKANA_ICH As List(Of String) = New List(Of String)
-                Dim TYOSYAKANA_ICHiran As Integer = 0
+                Dim TYOSYAKANA_OverWrite As Integer = 0
                 Dim SOSYO_ICH As List(Of String) = New List(Of String)
-                Dim SOSYO_ICHiran As Integer = 0
+                Dim SOSYO_OverWrite As Integer = 0
                 Dim SOSYOKANA_ICH As List(Of String) = New List(Of String)
-                Dim SOSYOKANA_ICHiran As Integer = 0
+                Dim SOSYOKANA_OverWrite As Integer = 0
                 Dim NAIYOU_ICH As List(Of String) = New List(Of String)
-                Dim NAIYOU_ICHiran As Integer = 0
+                Dim NAIYOU_OverWrite As Integer = 0
                 Dim CYUKI_ICH As List(Of String) = New List(Of String)
-                Dim CYUKI_ICHiran As Integer = 0
+                Dim CYUKI_OverWrite As Integer = 0
                 Dim ISBN_ICH As List(Of String) = New List(Of String)
-                Dim ISBN_ICHiran As Integer = 0
+                Dim ISBN_OverWrite As Integer = 0
                 Dim Slide As Long
                 Dim SQUENCENo As String
                 Dim KEYNo As String
@@ -275,14 +275,14 @@ Partial Public Class frm_122_Syosi
                             If TRC_DBrd("台帳フィールド名") = "TRCMARCNO" Then
                                 ' VB compares Nothing as equal to "", so a null tag and a
                                 ' blank tag both skip the store and leave the field's list and
-                                ' counter unchanged.
+                                ' overwrite flag unchanged.
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    ' Each field gets its own tag list and counter, filled
+                                    ' Each field gets its own tag list and overwrite flag, filled
                                     ' from the configured tag text, and the same pair is
                                     ' passed to Tagデータの出力 when a record is written. A new
                                     ' field needs a branch here, a case in the line switch,
                                     ' and a flush step in both flush blocks.
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, MARCNO_ICH, MARCNO_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, MARCNO_ICH, MARCNO_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
@@ -292,166 +292,166 @@ Partial Public Class frm_122_Syosi
                             ' and both joins need a tag list.
                             If TRC_DBrd("台帳フィールド名") = "分類記号" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, BUNRUI_ICH, BUNRUI_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, BUNRUI_ICH, BUNRUI_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, TAKEI_ICH, TAKEI_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, TAKEI_ICH, TAKEI_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "付記事項" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, FUKI_ICH, FUKI_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, FUKI_ICH, FUKI_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "判型" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, HANKEI_ICH, HANKEI_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, HANKEI_ICH, HANKEI_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "価格" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, KAKAKU_ICH, KAKAKU_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, KAKAKU_ICH, KAKAKU_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "版年" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, HANNEN_ICH, HANNEN_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, HANNEN_ICH, HANNEN_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "頁数" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, PAGE_ICH, PAGE_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, PAGE_ICH, PAGE_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "出版社" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, SYUP_ICH, SYUP_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, SYUP_ICH, SYUP_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "図書記号" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, TOSYO_ICH, TOSYO_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, TOSYO_ICH, TOSYO_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "別置記号" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, BET_ICH, BET_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, BET_ICH, BET_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "巻冊記号" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, KANSA_ICH, KANSA_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, KANSA_ICH, KANSA_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "利用対象" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, RIYO_ICH, RIYO_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, RIYO_ICH, RIYO_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "件名" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, KENM_ICH, KENM_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, KENM_ICH, KENM_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "副書名" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, FKSYO_ICH, FKSYO_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, FKSYO_ICH, FKSYO_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "副書名ｶﾅ" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, FKSYOKANA_ICH, FKSYOKANA_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, FKSYOKANA_ICH, FKSYOKANA_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "書名" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, SYOMEI_ICH, SYOMEI_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, SYOMEI_ICH, SYOMEI_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "書名ｶﾅ" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, SYOMEIKANA_ICH, SYOMEIKANA_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, SYOMEIKANA_ICH, SYOMEIKANA_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "著者名" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, TYOSYA_ICH, TYOSYA_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, TYOSYA_ICH, TYOSYA_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "著者名ｶﾅ" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, TYOSYAKANA_ICH, TYOSYAKANA_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, TYOSYAKANA_ICH, TYOSYAKANA_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "叢書名等" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, SOSYO_ICH, SOSYO_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, SOSYO_ICH, SOSYO_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "叢書名等ｶﾅ" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, SOSYOKANA_ICH, SOSYOKANA_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, SOSYOKANA_ICH, SOSYOKANA_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "内容紹介" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, NAIYOU_ICH, NAIYOU_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, NAIYOU_ICH, NAIYOU_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "注記" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, CYUKI_ICH, CYUKI_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, CYUKI_ICH, CYUKI_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "ISBN" Then
                                 If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
-                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, ISBN_ICH, ISBN_ICHiran) Then
+                                    If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, ISBN_ICH, ISBN_OverWrite) Then
                                         MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
@@ -620,15 +620,15 @@ Partial Public Class frm_122_Syosi
 
                 ' Reading restarts at the first line of the copy, using the same file number
                 ' as the format check.
-                FileOpen(Filename1, PATHMEI, OpenMode.Input)
+                FileOpen(filNumb, PATHMEI, OpenMode.Input)
                 StatusBar1.Text = "[ " & PATHMEI & " ] を読み込み中..."
                 StatusBar1.Refresh()
                 JPTR = 0
                 Dim DB_cnt As Integer = 0
-                Do While Not EOF(Filename1)
+                Do While Not EOF(filNumb)
                     Line = ""
                     TestStr1 = ""
-                    Line = LineInput(Filename1)
+                    Line = LineInput(filNumb)
 
                     ' Lines are trimmed first, so every column position below counts from the
                     ' first non-blank character. A line of blanks becomes empty and is skipped
@@ -1493,14 +1493,14 @@ Partial Public Class frm_122_Syosi
                                 aDataArray.Clear()
                                 GakPiece = ""
                             End If
-                            ' Each field is joined by Tagデータの出力, using its tag count from the
+                            ' Each field is joined by Tagデータの出力, using its overwrite flag from the
                             ' mapping. The result goes to the field's Text_WK_ variable only
                             ' when the record had values for it; when it had none, that
                             ' variable is not assigned here. The list and counter are then
                             ' cleared for the next record.
                             If StrMarcNo_Cnt > 0 Then
                                 StrMarcNo_Out = ""
-                                If Tagデータの出力(StrMarcNo, StrMarcNo_Out, MARCNO_ICHiran) Then
+                                If Tagデータの出力(StrMarcNo, StrMarcNo_Out, MARCNO_OverWrite) Then
                                     Text_WK_TrcMarcNo = StrMarcNo_Out.Trim
                                 End If
                             End If
@@ -1510,7 +1510,7 @@ Partial Public Class frm_122_Syosi
                             StrMarcNo.Clear()
                             If StrBaitai_Cnt > 0 Then
                                 StrBaitai_Out = ""
-                                If Tagデータの出力(StrBaitai, StrBaitai_Out, TAKEI_ICHiran) Then
+                                If Tagデータの出力(StrBaitai, StrBaitai_Out, TAKEI_OverWrite) Then
                                     Text_WK_BaiTai = StrBaitai_Out.Trim
                                 End If
                             End If
@@ -1520,7 +1520,7 @@ Partial Public Class frm_122_Syosi
                             StrBaitai.Clear()
                             If StrBunrui_Cnt > 0 Then
                                 StrBunrui_Out = ""
-                                If Tagデータの出力(StrBunrui, StrBunrui_Out, BUNRUI_ICHiran) Then
+                                If Tagデータの出力(StrBunrui, StrBunrui_Out, BUNRUI_OverWrite) Then
                                     Text_WK_BunRui = StrBunrui_Out.Trim
                                 End If
                             End If
@@ -1530,7 +1530,7 @@ Partial Public Class frm_122_Syosi
                             StrBunrui.Clear()
                             If StrFuki_Cnt > 0 Then
                                 StrFuki_Out = ""
-                                If Tagデータの出力(StrFuki, StrFuki_Out, FUKI_ICHiran) Then
+                                If Tagデータの出力(StrFuki, StrFuki_Out, FUKI_OverWrite) Then
                                     Text_WK_FukiJiko = StrFuki_Out.Trim
                                 End If
                             End If
@@ -1540,7 +1540,7 @@ Partial Public Class frm_122_Syosi
                             StrFuki.Clear()
                             If StrHankei_Cnt > 0 Then
                                 StrHankei_Out = ""
-                                If Tagデータの出力(StrHankei, StrHankei_Out, HANKEI_ICHiran) Then
+                                If Tagデータの出力(StrHankei, StrHankei_Out, HANKEI_OverWrite) Then
                                     Text_WK_HanGata = StrHankei_Out.Trim
                                 End If
                             End If
@@ -1550,7 +1550,7 @@ Partial Public Class frm_122_Syosi
                             StrHankei.Clear()
                             If StrKakaku_Cnt > 0 Then
                                 StrKakaku_Out = ""
-                                If Tagデータの出力(StrKakaku, StrKakaku_Out, KAKAKU_ICHiran) Then
+                                If Tagデータの出力(StrKakaku, StrKakaku_Out, KAKAKU_OverWrite) Then
                                     ' Only the first space-separated part of the joined prices
                                     ' is kept, so "1200 1500" gives "1200".
                                     Dim KakakuSplit() As String = Split(StrKakaku_Out.Trim.ToString, " ", -1, CompareMethod.Text)
@@ -1567,7 +1567,7 @@ Partial Public Class frm_122_Syosi
                             StrKakaku.Clear()
                             If StrHannen_Cnt > 0 Then
                                 StrHannen_Out = ""
-                                If Tagデータの出力(StrHannen, StrHannen_Out, HANNEN_ICHiran) Then
+                                If Tagデータの出力(StrHannen, StrHannen_Out, HANNEN_OverWrite) Then
                                     Text_WK_HanNen = StrHannen_Out.Trim
                                 End If
                             End If
@@ -1577,7 +1577,7 @@ Partial Public Class frm_122_Syosi
                             StrHannen.Clear()
                             If StrPage_Cnt > 0 Then
                                 StrPage_Out = ""
-                                If Tagデータの出力(StrPage, StrPage_Out, PAGE_ICHiran) Then
+                                If Tagデータの出力(StrPage, StrPage_Out, PAGE_OverWrite) Then
                                     Text_WK_PageSuu = StrPage_Out.Trim
                                 End If
                             End If
@@ -1587,7 +1587,7 @@ Partial Public Class frm_122_Syosi
                             StrPage.Clear()
                             If StrSyupan_Cnt > 0 Then
                                 StrSyupan_Out = ""
-                                If Tagデータの出力(StrSyupan, StrSyupan_Out, SYUP_ICHiran) Then
+                                If Tagデータの出力(StrSyupan, StrSyupan_Out, SYUP_OverWrite) Then
                                     Text_WK_ShuPanSya = StrSyupan_Out.Trim
                                 End If
                             End If
@@ -1597,7 +1597,7 @@ Partial Public Class frm_122_Syosi
                             StrSyupan.Clear()
                             If StrTosyo_Cnt > 0 Then
                                 StrTosyo_Out = ""
-                                If Tagデータの出力(StrTosyo, StrTosyo_Out, TOSYO_ICHiran) Then
+                                If Tagデータの出力(StrTosyo, StrTosyo_Out, TOSYO_OverWrite) Then
                                     Text_WK_ToshoKigo = StrTosyo_Out.Trim
                                 End If
                             End If
@@ -1607,7 +1607,7 @@ Partial Public Class frm_122_Syosi
                             StrTosyo.Clear()
                             If StrBetu_Cnt > 0 Then
                                 StrBetu_Out = ""
-                                If Tagデータの出力(StrBetu, StrBetu_Out, BET_ICHiran) Then
+                                If Tagデータの出力(StrBetu, StrBetu_Out, BET_OverWrite) Then
                                     Text_WK_BeTsuOki = StrBetu_Out.Trim
                                 End If
                             End If
@@ -1617,7 +1617,7 @@ Partial Public Class frm_122_Syosi
                             StrBetu.Clear()
                             If StrKansatu_Cnt > 0 Then
                                 StrKansatu_Out = ""
-                                If Tagデータの出力(StrKansatu, StrKansatu_Out, KANSA_ICHiran) Then
+                                If Tagデータの出力(StrKansatu, StrKansatu_Out, KANSA_OverWrite) Then
                                     Text_WK_KanSatu = StrKansatu_Out.ToString.Trim
                                 End If
                             End If
@@ -1627,7 +1627,7 @@ Partial Public Class frm_122_Syosi
                             StrKansatu.Clear()
                             If StrRiyo_Cnt > 0 Then
                                 StrRiyo_Out = ""
-                                If Tagデータの出力(StrRiyo, StrRiyo_Out, RIYO_ICHiran) Then
+                                If Tagデータの出力(StrRiyo, StrRiyo_Out, RIYO_OverWrite) Then
                                     Dim RiyoLen As Integer = Len(StrRiyo_Out)
                                     ' Codes are replaced by their name plus a space, in the
                                     ' longest-first order loaded above. UBound 0 means the
@@ -1648,7 +1648,7 @@ Partial Public Class frm_122_Syosi
                             StrRiyo.Clear()
                             If StrKenmei_Cnt > 0 Then
                                 StrKenmei_Out = ""
-                                If Tagデータの出力(StrKenmei, StrKenmei_Out, KENM_ICHiran) Then
+                                If Tagデータの出力(StrKenmei, StrKenmei_Out, KENM_OverWrite) Then
                                     Text_WK_Kenmei = StrKenmei_Out.Trim
                                 End If
                                 StrKenmei_Cnt = 0
@@ -1658,7 +1658,7 @@ Partial Public Class frm_122_Syosi
                             End If
                             If StrFkSyomeiKana_Cnt > 0 Then
                                 StrFkSyomeiKana_Out = ""
-                                If Tagデータの出力(StrFkSyomeiKana, StrFkSyomeiKana_Out, FKSYOKANA_ICHiran) Then
+                                If Tagデータの出力(StrFkSyomeiKana, StrFkSyomeiKana_Out, FKSYOKANA_OverWrite) Then
                                     ' Kana readings are narrowed again after joining, so
                                     ' values stored with full-width kana end up half-width;
                                     ' the title, author and series readings below do the same.
@@ -1671,7 +1671,7 @@ Partial Public Class frm_122_Syosi
                             StrFkSyomeiKana.Clear()
                             If StrFkSyomei_Cnt > 0 Then
                                 StrFkSyomei_Out = ""
-                                If Tagデータの出力(StrFkSyomei, StrFkSyomei_Out, FKSYO_ICHiran) Then
+                                If Tagデータの出力(StrFkSyomei, StrFkSyomei_Out, FKSYO_OverWrite) Then
                                     Text_WK_FkSyomei = StrFkSyomei_Out.Trim
                                 End If
                             End If
@@ -1681,7 +1681,7 @@ Partial Public Class frm_122_Syosi
                             StrFkSyomei.Clear()
                             If StrSyomeiKana_Cnt > 0 Then
                                 StrSyomeiKana_Out = ""
-                                If Tagデータの出力(StrSyomeiKana, StrSyomeiKana_Out, SYOMEIKANA_ICHiran) Then
+                                If Tagデータの出力(StrSyomeiKana, StrSyomeiKana_Out, SYOMEIKANA_OverWrite) Then
                                     Text_WK_SyomeiKn = StrConv(StrSyomeiKana_Out.Trim, vbNarrow)
                                 End If
                             End If
@@ -1691,7 +1691,7 @@ Partial Public Class frm_122_Syosi
                             StrSyomeiKana.Clear()
                             If StrSyomei_Cnt > 0 Then
                                 StrSyomei_Out = ""
-                                If Tagデータの出力(StrSyomei, StrSyomei_Out, SYOMEI_ICHiran) Then
+                                If Tagデータの出力(StrSyomei, StrSyomei_Out, SYOMEI_OverWrite) Then
                                     Text_WK_Syomei = StrSyomei_Out.Trim
                                 End If
                             End If
@@ -1701,7 +1701,7 @@ Partial Public Class frm_122_Syosi
                             StrSyomei.Clear()
                             If StrTyosyaKana_Cnt > 0 Then
                                 StrTyosyaKana_Out = ""
-                                If Tagデータの出力(StrTyosyaKana, StrTyosyaKana_Out, TYOSYAKANA_ICHiran) Then
+                                If Tagデータの出力(StrTyosyaKana, StrTyosyaKana_Out, TYOSYAKANA_OverWrite) Then
                                     Text_WK_TyosyameiKn = StrConv(StrTyosyaKana_Out.Trim, vbNarrow)
                                 End If
                             End If
@@ -1711,7 +1711,7 @@ Partial Public Class frm_122_Syosi
                             StrTyosyaKana.Clear()
                             If StrTyosya_Cnt > 0 Then
                                 StrTyosya_Out = ""
-                                If Tagデータの出力(StrTyosya, StrTyosya_Out, TYOSYA_ICHiran) Then
+                                If Tagデータの出力(StrTyosya, StrTyosya_Out, TYOSYA_OverWrite) Then
                                     Text_WK_Tyosyamei = StrTyosya_Out.Trim
                                 End If
                             End If
@@ -1721,7 +1721,7 @@ Partial Public Class frm_122_Syosi
                             StrTyosya.Clear()
                             If StrSosyo_Cnt > 0 Then
                                 StrSosyo_Out = ""
-                                If Tagデータの出力(StrSosyo, StrSosyo_Out, SOSYO_ICHiran) Then
+                                If Tagデータの出力(StrSosyo, StrSosyo_Out, SOSYO_OverWrite) Then
                                     Text_WK_Sosyomei = StrSosyo_Out.Trim
                                 End If
                             End If
@@ -1731,7 +1731,7 @@ Partial Public Class frm_122_Syosi
                             StrSosyo.Clear()
                             If StrSosyoKana_Cnt > 0 Then
                                 StrSosyoKana_Out = ""
-                                If Tagデータの出力(StrSosyoKana, StrSosyoKana_Out, SOSYOKANA_ICHiran) Then
+                                If Tagデータの出力(StrSosyoKana, StrSosyoKana_Out, SOSYOKANA_OverWrite) Then
                                     Text_WK_SosyomeiKn = StrConv(StrSosyoKana_Out.Trim, vbNarrow)
                                 End If
                             End If
@@ -1741,7 +1741,7 @@ Partial Public Class frm_122_Syosi
                             StrSosyoKana.Clear()
                             If StrNaiyou_Cnt > 0 Then
                                 StrNaiyou_Out = ""
-                                If Tagデータの出力(StrNaiyou, StrNaiyou_Out, NAIYOU_ICHiran) Then
+                                If Tagデータの出力(StrNaiyou, StrNaiyou_Out, NAIYOU_OverWrite) Then
                                     Text_WK_Naiyo = StrNaiyou_Out.Trim
                                 End If
                             End If
@@ -1751,7 +1751,7 @@ Partial Public Class frm_122_Syosi
                             StrNaiyou.Clear()
                             If StrCyuki_Cnt > 0 Then
                                 StrCyuki_Out = ""
-                                If Tagデータの出力(StrCyuki, StrCyuki_Out, CYUKI_ICHiran) Then
+                                If Tagデータの出力(StrCyuki, StrCyuki_Out, CYUKI_OverWrite) Then
                                     Text_WK_TyuuKi = StrCyuki_Out.Trim
                                 End If
                             End If
@@ -1761,7 +1761,7 @@ Partial Public Class frm_122_Syosi
                             StrCyuki.Clear()
                             If StrISBN_Cnt > 0 Then
                                 StrISBN_Out = ""
-                                If Tagデータの出力(StrISBN, StrISBN_Out, ISBN_ICHiran) Then
+                                If Tagデータの出力(StrISBN, StrISBN_Out, ISBN_OverWrite) Then
                                     Text_WK_ISBN = StrISBN_Out.Trim
                                 End If
                             End If
@@ -1779,7 +1779,7 @@ Partial Public Class frm_122_Syosi
                 Loop
                 ' The last record has no header line after it, so it is closed here with the
                 ' same steps as inside the loop.
-                FileClose(Filename1)
+                FileClose(filNumb)
                 ' The fallback to MaxTourokuNo also applies here, so the last record can be
                 ' written even if the file never set Text_WK_F8.
                 If Len(NZC(Text_WK_F8, "")) = 0 Then
@@ -1883,7 +1883,7 @@ Partial Public Class frm_122_Syosi
                     End If
                     If StrMarcNo_Cnt > 0 Then
                         StrMarcNo_Out = ""
-                        If Tagデータの出力(StrMarcNo, StrMarcNo_Out, MARCNO_ICHiran) Then
+                        If Tagデータの出力(StrMarcNo, StrMarcNo_Out, MARCNO_OverWrite) Then
                             Text_WK_TrcMarcNo = StrMarcNo_Out.Trim
                         End If
                     End If
@@ -1893,7 +1893,7 @@ Partial Public Class frm_122_Syosi
                     StrMarcNo.Clear()
                     If StrBaitai_Cnt > 0 Then
                         StrBaitai_Out = ""
-                        If Tagデータの出力(StrBaitai, StrBaitai_Out, TAKEI_ICHiran) Then
+                        If Tagデータの出力(StrBaitai, StrBaitai_Out, TAKEI_OverWrite) Then
                             Text_WK_BaiTai = StrBaitai_Out.Trim
                         End If
                     End If
@@ -1903,7 +1903,7 @@ Partial Public Class frm_122_Syosi
                     StrBaitai.Clear()
                     If StrBunrui_Cnt > 0 Then
                         StrBunrui_Out = ""
-                        If Tagデータの出力(StrBunrui, StrBunrui_Out, BUNRUI_ICHiran) Then
+                        If Tagデータの出力(StrBunrui, StrBunrui_Out, BUNRUI_OverWrite) Then
                             Text_WK_BunRui = StrBunrui_Out.Trim
                         End If
                     End If
@@ -1913,7 +1913,7 @@ Partial Public Class frm_122_Syosi
                     StrBunrui.Clear()
                     If StrFuki_Cnt > 0 Then
                         StrFuki_Out = ""
-                        If Tagデータの出力(StrFuki, StrFuki_Out, FUKI_ICHiran) Then
+                        If Tagデータの出力(StrFuki, StrFuki_Out, FUKI_OverWrite) Then
                             Text_WK_FukiJiko = StrFuki_Out.Trim
                         End If
                     End If
@@ -1923,7 +1923,7 @@ Partial Public Class frm_122_Syosi
                     StrFuki.Clear()
                     If StrHankei_Cnt > 0 Then
                         StrHankei_Out = ""
-                        If Tagデータの出力(StrHankei, StrHankei_Out, HANKEI_ICHiran) Then
+                        If Tagデータの出力(StrHankei, StrHankei_Out, HANKEI_OverWrite) Then
                             Text_WK_HanGata = StrHankei_Out.Trim
                         End If
                     End If
@@ -1933,7 +1933,7 @@ Partial Public Class frm_122_Syosi
                     StrHankei.Clear()
                     If StrKakaku_Cnt > 0 Then
                         StrKakaku_Out = ""
-                        If Tagデータの出力(StrKakaku, StrKakaku_Out, KAKAKU_ICHiran) Then
+                        If Tagデータの出力(StrKakaku, StrKakaku_Out, KAKAKU_OverWrite) Then
                             ' Same rule as inside the loop: only the first space-separated
                             ' price is kept.
                             Dim KakakuSplit() As String = Split(StrKakaku_Out.Trim.ToString, " ", -1, CompareMethod.Text)
@@ -1950,7 +1950,7 @@ Partial Public Class frm_122_Syosi
                     StrKakaku.Clear()
                     If StrHannen_Cnt > 0 Then
                         StrHannen_Out = ""
-                        If Tagデータの出力(StrHannen, StrHannen_Out, HANNEN_ICHiran) Then
+                        If Tagデータの出力(StrHannen, StrHannen_Out, HANNEN_OverWrite) Then
                             Text_WK_HanNen = StrHannen_Out.Trim
                         End If
                     End If
@@ -1960,7 +1960,7 @@ Partial Public Class frm_122_Syosi
                     StrHannen.Clear()
                     If StrPage_Cnt > 0 Then
                         StrPage_Out = ""
-                        If Tagデータの出力(StrPage, StrPage_Out, PAGE_ICHiran) Then
+                        If Tagデータの出力(StrPage, StrPage_Out, PAGE_OverWrite) Then
                             Text_WK_PageSuu = StrPage_Out.Trim
                         End If
                     End If
@@ -1970,7 +1970,7 @@ Partial Public Class frm_122_Syosi
                     StrPage.Clear()
                     If StrSyupan_Cnt > 0 Then
                         StrSyupan_Out = ""
-                        If Tagデータの出力(StrSyupan, StrSyupan_Out, SYUP_ICHiran) Then
+                        If Tagデータの出力(StrSyupan, StrSyupan_Out, SYUP_OverWrite) Then
                             Text_WK_ShuPanSya = StrSyupan_Out.Trim
                         End If
                     End If
@@ -1980,7 +1980,7 @@ Partial Public Class frm_122_Syosi
                     StrSyupan.Clear()
                     If StrTosyo_Cnt > 0 Then
                         StrTosyo_Out = ""
-                        If Tagデータの出力(StrTosyo, StrTosyo_Out, TOSYO_ICHiran) Then
+                        If Tagデータの出力(StrTosyo, StrTosyo_Out, TOSYO_OverWrite) Then
                             Text_WK_ToshoKigo = StrTosyo_Out.Trim
                         End If
                     End If
@@ -1990,7 +1990,7 @@ Partial Public Class frm_122_Syosi
                     StrTosyo.Clear()
                     If StrBetu_Cnt > 0 Then
                         StrBetu_Out = ""
-                        If Tagデータの出力(StrBetu, StrBetu_Out, BET_ICHiran) Then
+                        If Tagデータの出力(StrBetu, StrBetu_Out, BET_OverWrite) Then
                             Text_WK_BeTsuOki = StrBetu_Out.Trim
                         End If
                     End If
@@ -2000,7 +2000,7 @@ Partial Public Class frm_122_Syosi
                     StrBetu.Clear()
                     If StrKansatu_Cnt > 0 Then
                         StrKansatu_Out = ""
-                        If Tagデータの出力(StrKansatu, StrKansatu_Out, KANSA_ICHiran) Then
+                        If Tagデータの出力(StrKansatu, StrKansatu_Out, KANSA_OverWrite) Then
                             Text_WK_KanSatu = StrKansatu_Out.ToString.Trim
                         End If
                     End If
@@ -2010,7 +2010,7 @@ Partial Public Class frm_122_Syosi
                     StrKansatu.Clear()
                     If StrRiyo_Cnt > 0 Then
                         StrRiyo_Out = ""
-                        If Tagデータの出力(StrRiyo, StrRiyo_Out, RIYO_ICHiran) Then
+                        If Tagデータの出力(StrRiyo, StrRiyo_Out, RIYO_OverWrite) Then
                             Dim RiyoLen As Integer = Len(StrRiyo_Out)
                             ' Same longest-first replacement as inside the loop; an empty code
                             ' table leaves the text as it is.
@@ -2030,7 +2030,7 @@ Partial Public Class frm_122_Syosi
                     StrRiyo.Clear()
                     If StrKenmei_Cnt > 0 Then
                         StrKenmei_Out = ""
-                        If Tagデータの出力(StrKenmei, StrKenmei_Out, KENM_ICHiran) Then
+                        If Tagデータの出力(StrKenmei, StrKenmei_Out, KENM_OverWrite) Then
                             Text_WK_Kenmei = StrKenmei_Out.Trim
                         End If
                         StrKenmei_Cnt = 0
@@ -2040,7 +2040,7 @@ Partial Public Class frm_122_Syosi
                     End If
                     If StrFkSyomeiKana_Cnt > 0 Then
                         StrFkSyomeiKana_Out = ""
-                        If Tagデータの出力(StrFkSyomeiKana, StrFkSyomeiKana_Out, FKSYOKANA_ICHiran) Then
+                        If Tagデータの出力(StrFkSyomeiKana, StrFkSyomeiKana_Out, FKSYOKANA_OverWrite) Then
                             Text_WK_FkSyomeiKn = StrConv(StrFkSyomeiKana_Out.Trim, vbNarrow)
                         End If
                     End If
@@ -2050,7 +2050,7 @@ Partial Public Class frm_122_Syosi
                     StrFkSyomeiKana.Clear()
                     If StrFkSyomei_Cnt > 0 Then
                         StrFkSyomei_Out = ""
-                        If Tagデータの出力(StrFkSyomei, StrFkSyomei_Out, FKSYO_ICHiran) Then
+                        If Tagデータの出力(StrFkSyomei, StrFkSyomei_Out, FKSYO_OverWrite) Then
                             Text_WK_FkSyomei = StrFkSyomei_Out.Trim
                         End If
                     End If
@@ -2060,7 +2060,7 @@ Partial Public Class frm_122_Syosi
                     StrFkSyomei.Clear()
                     If StrSyomeiKana_Cnt > 0 Then
                         StrSyomeiKana_Out = ""
-                        If Tagデータの出力(StrSyomeiKana, StrSyomeiKana_Out, SYOMEIKANA_ICHiran) Then
+                        If Tagデータの出力(StrSyomeiKana, StrSyomeiKana_Out, SYOMEIKANA_OverWrite) Then
                             Text_WK_SyomeiKn = StrConv(StrSyomeiKana_Out.Trim, vbNarrow)
                         End If
                     End If
@@ -2070,7 +2070,7 @@ Partial Public Class frm_122_Syosi
                     StrSyomeiKana.Clear()
                     If StrSyomei_Cnt > 0 Then
                         StrSyomei_Out = ""
-                        If Tagデータの出力(StrSyomei, StrSyomei_Out, SYOMEI_ICHiran) Then
+                        If Tagデータの出力(StrSyomei, StrSyomei_Out, SYOMEI_OverWrite) Then
                             Text_WK_Syomei = StrSyomei_Out.Trim
                         End If
                     End If
@@ -2080,7 +2080,7 @@ Partial Public Class frm_122_Syosi
                     StrSyomei.Clear()
                     If StrTyosyaKana_Cnt > 0 Then
                         StrTyosyaKana_Out = ""
-                        If Tagデータの出力(StrTyosyaKana, StrTyosyaKana_Out, TYOSYAKANA_ICHiran) Then
+                        If Tagデータの出力(StrTyosyaKana, StrTyosyaKana_Out, TYOSYAKANA_OverWrite) Then
                             Text_WK_TyosyameiKn = StrConv(StrTyosyaKana_Out.Trim, vbNarrow)
                         End If
                     End If
@@ -2090,7 +2090,7 @@ Partial Public Class frm_122_Syosi
                     StrTyosyaKana.Clear()
                     If StrTyosya_Cnt > 0 Then
                         StrTyosya_Out = ""
-                        If Tagデータの出力(StrTyosya, StrTyosya_Out, TYOSYA_ICHiran) Then
+                        If Tagデータの出力(StrTyosya, StrTyosya_Out, TYOSYA_OverWrite) Then
                             Text_WK_Tyosyamei = StrTyosya_Out.Trim
                         End If
                     End If
@@ -2101,7 +2101,7 @@ Partial Public Class frm_122_Syosi
                     If StrSosyo_Cnt > 0 Then
                         If StrSosyo_Cnt > 0 Then
                             StrSosyo_Out = ""
-                            If Tagデータの出力(StrSosyo, StrSosyo_Out, SOSYO_ICHiran) Then
+                            If Tagデータの出力(StrSosyo, StrSosyo_Out, SOSYO_OverWrite) Then
                                 Text_WK_Sosyomei = StrSosyo_Out.Trim
                             End If
                         End If
@@ -2112,7 +2112,7 @@ Partial Public Class frm_122_Syosi
                     End If
                     If StrSosyoKana_Cnt > 0 Then
                         StrSosyoKana_Out = ""
-                        If Tagデータの出力(StrSosyoKana, StrSosyoKana_Out, SOSYOKANA_ICHiran) Then
+                        If Tagデータの出力(StrSosyoKana, StrSosyoKana_Out, SOSYOKANA_OverWrite) Then
                             Text_WK_SosyomeiKn = StrConv(StrSosyoKana_Out.Trim, vbNarrow)
                         End If
                     End If
@@ -2123,7 +2123,7 @@ Partial Public Class frm_122_Syosi
                     If StrNaiyou_Cnt > 0 Then
                         If StrNaiyou_Cnt > 0 Then
                             StrNaiyou_Out = ""
-                            If Tagデータの出力(StrNaiyou, StrNaiyou_Out, NAIYOU_ICHiran) Then
+                            If Tagデータの出力(StrNaiyou, StrNaiyou_Out, NAIYOU_OverWrite) Then
                                 Text_WK_Naiyo = StrNaiyou_Out.Trim
                             End If
                         End If
@@ -2134,7 +2134,7 @@ Partial Public Class frm_122_Syosi
                     End If
                     If StrCyuki_Cnt > 0 Then
                         StrCyuki_Out = ""
-                        If Tagデータの出力(StrCyuki, StrCyuki_Out, CYUKI_ICHiran) Then
+                        If Tagデータの出力(StrCyuki, StrCyuki_Out, CYUKI_OverWrite) Then
                             Text_WK_TyuuKi = StrCyuki_Out.Trim
                         End If
                         StrCyuki_Cnt = 0
@@ -2144,7 +2144,7 @@ Partial Public Class frm_122_Syosi
                     End If
                     If StrISBN_Cnt > 0 Then
                         StrISBN_Out = ""
-                        If Tagデータの出力(StrISBN, StrISBN_Out, ISBN_ICHiran) Then
+                        If Tagデータの出力(StrISBN, StrISBN_Out, ISBN_OverWrite) Then
                             Text_WK_ISBN = StrISBN_Out.Trim
                         End If
                         StrISBN_Cnt = 0
@@ -2155,7 +2155,7 @@ Partial Public Class frm_122_Syosi
                     JPTR = JPTR + 1
                     INsert_Book()
                 End If
-                FileClose(Filename1)
+                FileClose(filNumb)
             End If
         End If
         ' This also runs when Dir found no file, so the list is rebuilt and the completion
@@ -2176,7 +2176,7 @@ Partial Public Class frm_122_Syosi
         Catch ex As Exception
             StatusBar1.Text = ""
             StatusBar1.Refresh()
-            FileClose(Filename1)
+            FileClose(filNumb)
             MessageBox.Show("TRCDデータ取込み異常終了しました。", "TRCD", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 

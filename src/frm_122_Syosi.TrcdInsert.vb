@@ -15,7 +15,7 @@ Partial Public Class frm_122_Syosi
                                     ByVal IN_分類記号 As String, ByVal IN_媒体種別CD As String, ByVal IN_別置記号 As String, ByVal IN_図書記号 As String, ByVal IN_巻冊記号 As String, ByVal IN_付記事項 As String, ByVal IN_登録番号 As String, ByVal IN_受入日 As String, ByVal IN_注記 As String, ByVal IN_備考 As String) As Boolean
 
 
-        Dim Context As String
+        Dim strSQL As String
 
         'SQLパラメータ値
         Dim paramValues As New List(Of String)
@@ -92,114 +92,114 @@ Partial Public Class frm_122_Syosi
             ' Trim("0") strips '0' characters at both ends, e.g. "0あい0" becomes "あい".
             IN_資料名かな = IN_資料名かな.Trim("0")
 
-            Context = "Insert Into Trcd ("
+            strSQL = "Insert Into Trcd ("
 
-            Context = Context + "ISBN, "
-            Context = Context + "書名,"
-            Context = Context + "書名ふりがな, "
-            Context = Context + "叢書名等, "
-            Context = Context + "叢書名等かな, "
-            Context = Context + "著者名, "
-            Context = Context + "著者名ふりがな, "
-            Context = Context + "出版社, "
-            Context = Context + "出版年, "
-            Context = Context + "頁数, "
-            Context = Context + "判型, "
-            Context = Context + "価格, "
-            Context = Context + "TRCMARCNO, "
+            strSQL = strSQL + "ISBN, "
+            strSQL = strSQL + "書名,"
+            strSQL = strSQL + "書名ふりがな, "
+            strSQL = strSQL + "叢書名等, "
+            strSQL = strSQL + "叢書名等かな, "
+            strSQL = strSQL + "著者名, "
+            strSQL = strSQL + "著者名ふりがな, "
+            strSQL = strSQL + "出版社, "
+            strSQL = strSQL + "出版年, "
+            strSQL = strSQL + "頁数, "
+            strSQL = strSQL + "判型, "
+            strSQL = strSQL + "価格, "
+            strSQL = strSQL + "TRCMARCNO, "
 
-            Context = Context + "内容紹介, "
-            Context = Context + "件名,"
-            Context = Context + "副書名, "
-            Context = Context + "副書名かな,"
-            Context = Context + "ID, "
-            Context = Context + "学習件名, "
-            Context = Context + "利用対象,"
+            strSQL = strSQL + "内容紹介, "
+            strSQL = strSQL + "件名,"
+            strSQL = strSQL + "副書名, "
+            strSQL = strSQL + "副書名かな,"
+            strSQL = strSQL + "ID, "
+            strSQL = strSQL + "学習件名, "
+            strSQL = strSQL + "利用対象,"
 
-            Context = Context + "分類記号,"
-            Context = Context + "別置記号,"
-            Context = Context + "図書記号,"
-            Context = Context + "巻冊記号,"
-            Context = Context + "付記事項,"
-            Context = Context + "登録番号,"
-            Context = Context + "受入日,"
-            Context = Context + "注記,"
-            Context = Context + "備考"
-            Context = Context + ") "
-            Context = Context + "VALUES("
+            strSQL = strSQL + "分類記号,"
+            strSQL = strSQL + "別置記号,"
+            strSQL = strSQL + "図書記号,"
+            strSQL = strSQL + "巻冊記号,"
+            strSQL = strSQL + "付記事項,"
+            strSQL = strSQL + "登録番号,"
+            strSQL = strSQL + "受入日,"
+            strSQL = strSQL + "注記,"
+            strSQL = strSQL + "備考"
+            strSQL = strSQL + ") "
+            strSQL = strSQL + "VALUES("
 
 
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(IN_ISBN)
 
 
             ' Title fields swap ' for the full-width ’, while the code fields below drop '
             ' entirely.
             IN_資料名 = Replace(IN_資料名, "'", "’")
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(IN_資料名)
 
             IN_資料名かな = Replace(IN_資料名かな, "'", "’")
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(IN_資料名かな)
 
             IN_叢書名 = Replace(IN_叢書名, "'", "’")
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(IN_叢書名)
 
             IN_叢書名かな = Replace(IN_叢書名かな, "'", "’")
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(IN_叢書名かな)
 
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(IN_著者名)
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(IN_著者名かな)
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(IN_出版社)
 
             ' An empty year writes a literal Null and adds no parameter, which keeps the
             ' placeholder count equal to paramValues.Count. The same pattern is used for price,
             ' ID, registration number and received date.
             If IN_出版年 = "" Then
-                Context = Context + "Null,"
+                strSQL = strSQL + "Null,"
             Else
-                Context = Context + "?,"
+                strSQL = strSQL + "?,"
                 paramValues.Add(IN_出版年)
             End If
 
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(IN_頁数)
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(IN_大きさ)
 
             If IN_本体価格 = "" Then
-                Context = Context + "Null,"
+                strSQL = strSQL + "Null,"
             Else
-                Context = Context + "?,"
+                strSQL = strSQL + "?,"
                 paramValues.Add(IN_本体価格)
             End If
 
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(IN_TRCMARCNO)
 
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(IN_内容紹介)
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(IN_件名)
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(Trim(IN_副書名))
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(Trim(IN_副書名かな))
             If IN_ID = "" Then
-                Context = Context + "Null,"
+                strSQL = strSQL + "Null,"
             Else
-                Context = Context + "?,"
+                strSQL = strSQL + "?,"
                 paramValues.Add(IN_ID)
             End If
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(IN_学習件名)
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(IN_利用対象)
             IN_分類記号 = Replace(IN_分類記号, "'", "")
             ' A non-numeric classification is stored as an empty string, not Null.
@@ -294,35 +294,35 @@ Partial Public Class frm_122_Syosi
             IN_注記 = Replace(IN_注記, "'", "")
             IN_備考 = Replace(IN_備考, "'", "")
 
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(IN_分類記号)
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(IN_別置記号)
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(IN_図書記号)
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(IN_巻冊記号)
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(IN_付記事項)
 
             If IN_登録番号 = "" Then
-                Context = Context + "Null,"
+                strSQL = strSQL + "Null,"
             Else
-                Context = Context + "?,"
+                strSQL = strSQL + "?,"
                 paramValues.Add(IN_登録番号)
             End If
 
             ' A bare midnight time string counts as no received date.
             If (IN_受入日 = "") Or (IN_受入日 = "0:00:00") Then
-                Context = Context + "Null,"
+                strSQL = strSQL + "Null,"
             Else
-                Context = Context + "?,"
+                strSQL = strSQL + "?,"
                 paramValues.Add(IN_受入日)
             End If
 
-            Context = Context + "?,"
+            strSQL = strSQL + "?,"
             paramValues.Add(IN_注記)
-            Context = Context + "?)"
+            strSQL = strSQL + "?)"
             paramValues.Add(IN_備考)
 
 
@@ -331,7 +331,7 @@ Partial Public Class frm_122_Syosi
             connect = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" + Application.StartupPath + "\BOOKDATA\TrcDB.mdb"
             oConn_book = New OleDb.OleDbConnection(connect) 'DBに接続
 
-            oCom_book = New OleDb.OleDbCommand(Context, oConn_book) 'DBに接続コマンド
+            oCom_book = New OleDb.OleDbCommand(strSQL, oConn_book) 'DBに接続コマンド
             For Each paramValue As String In paramValues
                 ' OleDb binds "?" placeholders by position, not by name, so paramValues must stay
                 ' in the same order as the column list. Nothing is sent as an empty string.
