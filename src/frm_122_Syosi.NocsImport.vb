@@ -48,13 +48,13 @@ Partial Public Class frm_122_Syosi
             FileOpen(intFD, Mdbp, OpenMode.Input)
             If Not EOF(intFD) Then strLine = LineInput(intFD)
             If strLine = "" Then                          '1行目が空行ならだめ！
-                MsgBox("Nocsのファイルではありません。", 16, "Nocs取り込みエラー")
+                MsgBox("Nocsのファイルではありません。", MsgBoxStyle.Critical, "Nocs取り込みエラー")
                 FileClose(intFD)
                 Exit Function                             '次へ処理          2011/10/18   Ok
             End If
             'ﾉｯｸスのファイルは１行目が"001"で始まる
             If Mid(strLine, 1, 3) <> "001" Then
-                MsgBox("ファイル形式が「Nocs」ではありません。", 16, "Nocs取り込みエラー")
+                MsgBox("ファイル形式が「Nocs」ではありません。", MsgBoxStyle.Critical, "Nocs取り込みエラー")
                 FileClose(intFD)
                 Exit Function
             End If
