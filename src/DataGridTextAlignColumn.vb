@@ -30,7 +30,7 @@ Public Class DataGridTextAlignColumn
             End Select
             sf.LineAlignment = StringAlignment.Center
             sf.FormatFlags = StringFormatFlags.NoWrap
-            g.DrawString(strText, DataGridTableStyle.DataGrid.Font, foreBrush, RectangleF.op_Implicit(bounds), sf)
+            g.DrawString(strText, DataGridTableStyle.DataGrid.Font, foreBrush, bounds, sf)
         End Using
     End Sub
 

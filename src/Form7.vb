@@ -35,8 +35,8 @@ Public Class Form7
             Dim DataCnt As Integer = 0
             For r As Integer = 0 To X_KugiriData.Count - 1
                 Dim X_Data2 As String = ""
-                X_Data2 = X_KugiriData(r).ToString()
-                If X_Data2 Is Nothing OrElse X_Data2.ToString.Trim = "" Then
+                X_Data2 = X_KugiriData(r)
+                If X_Data2 Is Nothing OrElse X_Data2.Trim = "" Then
                     DataCnt += 1
                     Continue For
                 End If
@@ -161,7 +161,7 @@ Public Class Form7
                             '半角にしてから全角変換
                             Dim ckchar As String = ChrChng(Cell.Value, "／", "/")
                             HOST_DETAIL &= ckchar.Trim
-                            If String.IsNullOrEmpty(Convert.ToString(ckchar.Trim)) = False Then
+                            If String.IsNullOrEmpty(ckchar.Trim) = False Then
                                 HOST_DETAIL_FLG = False
                                 HOST_DETAIL &= "``"
                             Else

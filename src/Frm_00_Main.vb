@@ -604,7 +604,7 @@ Public Class Frm_00_Main
 					MSG = MSG + ""
 				End If
 
-				MSG += CStr(dr("メッセージ")).ToString
+				MSG += CStr(dr("メッセージ"))
 
 			Loop
 		Catch ex As Exception

@@ -283,7 +283,6 @@ Partial Public Class frm_122_Syosi
         Dim IsbnNo As String = ""
         Dim IsbnJoken1 As String = ""
         Dim IsbnJoken2 As String = ""
-        Dim IsbnJoken3 As String = ""
         Dim IsbnPart1 As String
         Dim IsbnPart2 As String
         Dim IsbnPart3 As String
@@ -359,8 +358,7 @@ Partial Public Class frm_122_Syosi
                         Dim IsbnPart4 As String = IsbnNo.Substring(10, 2)
                         Dim IsbnPart5 As String = IsbnNo.Substring(12, 1)
                         IsbnNo = IsbnPart1 & "-" & IsbnPart2 & "-" & IsbnPart3 & "-" & IsbnPart4 & "-" & IsbnPart5
-                        IsbnJoken3 = IsbnNo
-                        SEQL = "WHERE ISBN='" & Replace(IsbnJoken3, "'", "''") & "' "
+                        SEQL = "WHERE ISBN='" & Replace(IsbnNo, "'", "''") & "' "
 
                     Case Else
                         ' Any other length is compared exactly as it stands after hyphen removal.
@@ -640,7 +638,6 @@ Partial Public Class frm_122_Syosi
         Dim IsbnNo As String = ""
         Dim IsbnJoken1 As String = ""
         Dim IsbnJoken2 As String = ""
-        Dim IsbnJoken3 As String = ""
 
         Dim yomi_Kensaku As String = ""
         Dim Sosyo As String = ""
@@ -661,8 +658,7 @@ Partial Public Class frm_122_Syosi
                         IsbnJoken2 = "ISBN " & MC.Str.ConvWhereCondition(IsbnJoken2, Nothing, Nothing)
                         SEQL = "WHERE " & IsbnJoken2
                     Case 13
-                        IsbnJoken3 = No
-                        SEQL = "WHERE ISBN='" & Replace(IsbnJoken3, "'", "''") & "' "
+                        SEQL = "WHERE ISBN='" & Replace(No, "'", "''") & "' "
                     Case Else
                         SEQL = "WHERE ISBN ='" & Replace(No, "'", "''") & "' "
                 End Select

@@ -44,7 +44,6 @@ Partial Public Class frm_122_Syosi
         Dim xmlDoc As New System.Xml.XmlDocument
         Dim tmp_text As String
         Dim buff As Object
-        Dim tmp_Year As String
         Dim i As Integer
         Dim Cnt_Tag As Integer = 0            'ノードカウント
         Dim Cnt As Integer = 0                'item_1件あたりのノード
@@ -346,9 +345,7 @@ Partial Public Class frm_122_Syosi
 
                                                                         If UBound(buff) > 0 Then txt_Size = StrConv(buff(1), vbNarrow)
                                                                     Case "abstract"  '内容
-                                                                        Dim tmp_abstract As String
-                                                                        tmp_abstract = reader_2.ReadString
-                                                                        txt_Content = tmp_abstract.Replace(",", "、")
+                                                                        txt_Content = reader_2.ReadString.Replace(",", "、")
                                                                     Case "metadata"
                                                                         i = 1
                                                                         Exit While
@@ -430,10 +427,9 @@ Partial Public Class frm_122_Syosi
                                                 End If
                                             End If
                                         Case "issued"        '出版年
-                                            tmp_Year = reader_1.ReadString
                                             ' Keeps the first four characters: "2019.4" gives
                                             ' "2019".
-                                            txt_Year = Mid(tmp_Year, 1, 4)
+                                            txt_Year = Mid(reader_1.ReadString, 1, 4)
                                         Case "seriesTitle"   '叢書名
                                             txt_Seriesa = reader_1.ReadString
                                         Case "titleTranscription"   '書名よみがな

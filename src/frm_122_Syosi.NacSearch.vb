@@ -121,7 +121,7 @@ Partial Public Class frm_122_Syosi
 
             Do While r.Read
                 '取得結果をグリッドへ追加する。
-                tblDate.Rows.Add(New Object() {r("ISBN1"), CType(r("書名1"), String), r("書名ふりがな1"), _
+                tblDate.Rows.Add(New Object() {r("ISBN1"), r("書名1"), r("書名ふりがな1"), _
                                               r("著者名1"), r("著者名ふりがな1"), r("出版社1"), _
                                               r("出版年"), r("価格"), r("叢書名等1"), r("頁数1"), r("分類記号1"), r("別置記号1"), _
                                               r("件名1"), r("内容1"), r("判型1"), r("巻冊記号1"), r("付記事項1"), r("叢書名等かな1")})
@@ -264,7 +264,7 @@ Partial Public Class frm_122_Syosi
             Else
                 Do While r.Read
 
-                    tblDate.Rows.Add(New Object() {r("ISBN1"), CType(r("書名1"), String), r("書名ふりがな1"), _
+                    tblDate.Rows.Add(New Object() {r("ISBN1"), r("書名1"), r("書名ふりがな1"), _
                                                   r("著者名1"), r("著者名ふりがな1"), r("出版社1"), _
                                                   r("出版年"), r("価格"), r("叢書名等1"), r("頁数1"), r("分類記号1"), r("別置記号1"), _
                                                   r("件名1"), r("内容1"), r("判型1"), r("巻冊記号1"), r("付記事項1"), r("叢書名等かな1")})

@@ -16,7 +16,6 @@ Partial Public Class frm_122_Syosi
         Dim Command As New SqlCommand()
         Dim strWhere1 As String = ""
         Dim strWhere2 As String = ""
-        Dim strWhere3 As String = ""
         Dim strWhere4 As String = ""
         Dim strWhere As String = ""
 
@@ -55,8 +54,7 @@ Partial Public Class frm_122_Syosi
                 ' Thirteen digits are re-hyphenated 3-1-6-2-1, e.g. 9784123456789 becomes
                 ' 978-4-123456-78-9. This hyphenated form is what the search query sends.
                 strQuery = strISBN1 & "-" & strISBN2 & "-" & strISBN3 & "-" & strISBN4 & "-" & strISBN5
-                strWhere3 = strQuery
-                strWhere4 = strWhere3
+                strWhere4 = strQuery
             Case Else
                 strWhere4 = IN_BOOK_ISBN
         End Select
@@ -198,11 +196,9 @@ Partial Public Class frm_122_Syosi
                         txt_Publisha = strAPIURL.Replace(vbCrLf, "、")
 
                     ElseIf i = 4 Then
-                        Dim wk1 As String
-                        wk1 = strAPIURL
                         ' The first four characters are kept, e.g. 2015.3 gives 2015. An empty
                         ' value gives an empty string.
-                        txt_Year = Mid(wk1, 1, 4)
+                        txt_Year = Mid(strAPIURL, 1, 4)
 
                     ElseIf i = 5 Then
                         If Not IsNull(strAPIURL) Then
@@ -267,9 +263,7 @@ Partial Public Class frm_122_Syosi
 
                     ElseIf i = 10 Then
                         If Not IsNull(strAPIURL) Then
-                            Dim wk1 As String
-                            wk1 = strAPIURL
-                            txt_BookName_Y = StrConv(wk1, VbStrConv.Narrow)
+                            txt_BookName_Y = StrConv(strAPIURL, VbStrConv.Narrow)
                         End If
 
                     ElseIf i = 11 Then

@@ -17,7 +17,6 @@ Partial Public Class frm_122_Syosi
         Dim CMD As New SqlClient.SqlCommand
         Dim work_BOOK_CODER As String = ""
         Dim work_BOOK_ISBN1 As String = ""
-        Dim work_BOOK_DATER As String = ""
         Dim ISBN_CHK As String = ""
 
         'ISBN分割・整形
@@ -60,9 +59,7 @@ Partial Public Class frm_122_Syosi
                 wISBNe = ISBN_CHK.Substring(12, 1)
                 ' 3-1-6-2-1 grouping. Example: "9784123456789" becomes "978-4-123456-78-9".
                 ISBN_CHK = wISBNa & "-" & wISBNb & "-" & wISBNc & "-" & wISBNd & "-" & wISBNe
-                work_BOOK_DATER = ISBN_CHK
-
-                work_BOOK_CODER = work_BOOK_DATER
+                work_BOOK_CODER = ISBN_CHK
             Case Else
                 work_BOOK_CODER = IN_BOOK_ISBN
         End Select
@@ -195,10 +192,9 @@ Partial Public Class frm_122_Syosi
 
                     Case 4                                                   '出版年
                         '----------------------------------------
-                        Dim wKaigyou_Mid As String = wKaigyou
                         ' Keeps the first 4 characters of the issue date. Example: "2015.3" gives
                         ' "2015".
-                        txt_Year = Mid(wKaigyou_Mid, 1, 4)
+                        txt_Year = Mid(wKaigyou, 1, 4)
                         '----------------------------------------
                     Case 5                                                   '注記
                         '----------------------------------------
@@ -269,8 +265,7 @@ Partial Public Class frm_122_Syosi
                     Case 10                                                  '書名(Y)
                         '----------------------------------------
                         If IsNull(wKaigyou) = False Then
-                            Dim wKaigyou_Mid As String = wKaigyou
-                            txt_BookName_Y = StrConv(wKaigyou_Mid, VbStrConv.Narrow)
+                            txt_BookName_Y = StrConv(wKaigyou, VbStrConv.Narrow)
                         End If
                         '----------------------------------------
 

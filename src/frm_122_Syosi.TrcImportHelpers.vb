@@ -75,7 +75,7 @@ Partial Public Class frm_122_Syosi
         If Not TmpDig = 0 Then
             TmpDig = 10 - CDbl(TmpDig)
         Else
-            TmpDig = CStr(0)
+            TmpDig = "0"
         End If
 
         Dim KANI As String = Moto.Substring(0, 3)
@@ -222,15 +222,15 @@ Partial Public Class frm_122_Syosi
                 ' Each tag keeps only its first six characters with '*' removed, and its position
                 ' in the list becomes its rank. A token shorter than six characters, or an empty
                 ' value, throws here, and the method returns False after the error box.
-                Buff010 = strarray(0).ToString.Substring(0, 6)
+                Buff010 = strarray(0).Substring(0, 6)
                 TAG_SRTNo.Add(Buff010.Trim.Replace("*", ""))
 
             Else
                 For i = 0 To UBound(strarray)
                     ' Runs of spaces produce empty tokens, and these are skipped only in this
                     ' branch.
-                    If Not strarray(i) Is Nothing AndAlso Not strarray(i).ToString.Trim = "" Then
-                        Buff010 = strarray(i).ToString.Substring(0, 6)
+                    If Not strarray(i) Is Nothing AndAlso Not strarray(i).Trim = "" Then
+                        Buff010 = strarray(i).Substring(0, 6)
                         TAG_SRTNo.Add(Buff010.Trim.Replace("*", ""))
                     Else
 
@@ -257,12 +257,10 @@ Partial Public Class frm_122_Syosi
 
         Try
 
-            Dim sSFormat As String
             Dim Buff_TAG010 As String
             Dim iTAG_IDX As Integer
             Dim i As Long
 
-            sSFormat = sData_Text
             iTAG_IDX = iTAG_IDX + 1
 
             Buff_TAG010 = Strings.Left(sIn_Text, 6)
@@ -297,7 +295,7 @@ Partial Public Class frm_122_Syosi
             '並び順番号 & 数字3ケタ + TAGNO + タグ文言
             TAGDAT_Buff = sOUT_KEY_VAL & sOUT_SEQ_VAL & Text_WK_Delimiter & _
                           Buff_TAG010 & Text_WK_Delimiter & _
-                          sSFormat
+                          sData_Text
 
             TAGDAT_TBL.Add(TAGDAT_Buff)
 
@@ -337,7 +335,7 @@ Partial Public Class frm_122_Syosi
                 Dim aBuff() As String
 
                 For iTAGDAT_TBL = 0 To sTAGDAT_TBL.Count - 1
-                    aBuff = Split(sTAGDAT_TBL.Item(iTAGDAT_TBL).ToString(), Text_WK_Delimiter, -1, CompareMethod.Text)
+                    aBuff = Split(sTAGDAT_TBL.Item(iTAGDAT_TBL), Text_WK_Delimiter, -1, CompareMethod.Text)
                     If UBound(aBuff) = 0 Then
 
                     Else
@@ -377,8 +375,6 @@ Partial Public Class frm_122_Syosi
 
                 For Each Key As String In seq_item_table.Keys
 
-                    Dim tsuginoKeyName As String
-                    tsuginoKeyName = Key
                     Dim KOUHO As String
                     ' x1 advances in step with the For Each over Keys, and both enumerate the same
                     ' unchanged dictionary, so Item(x1) is this Key's entry. Value(0) is the first
@@ -389,8 +385,8 @@ Partial Public Class frm_122_Syosi
                     ' Indexing the live list would skip the line that follows each removal.
                     Dim aTAG_Data As List(Of String) = New List(Of String)(sTAGDAT_TBL)
                     For i As Long = 0 To aTAG_Data.Count - 1
-                        Dim ichiran_moto As String = aTAG_Data.Item(i).ToString()
-                        Dim aBuffsearch() As String = Split(aTAG_Data.Item(i).ToString(), Text_WK_Delimiter, -1, CompareMethod.Text)
+                        Dim ichiran_moto As String = aTAG_Data.Item(i)
+                        Dim aBuffsearch() As String = Split(aTAG_Data.Item(i), Text_WK_Delimiter, -1, CompareMethod.Text)
 
                         If UBound(aBuffsearch) = 0 Then
                             Continue For
@@ -400,7 +396,7 @@ Partial Public Class frm_122_Syosi
                         ' Within this group every line whose tag differs from the chosen one is
                         ' dropped. All lines carrying the chosen tag stay, so a repeated field of
                         ' the winning tag keeps every occurrence.
-                        If tsuginoKeyName = Mid(aBuffsearch(0), 1, 3) Then
+                        If Key = Mid(aBuffsearch(0), 1, 3) Then
                             If KOUHO = aBuffsearch(1) Then
                             Else
                                 sTAGDAT_TBL.Remove(ichiran_moto)
@@ -420,24 +416,24 @@ Partial Public Class frm_122_Syosi
 
             For i8Buff = 0 To sTAGDAT_TBL.Count - 1
 
-                aTBL = Split(sTAGDAT_TBL.Item(i8Buff).ToString, Text_WK_Delimiter, -1, CompareMethod.Text)
+                aTBL = Split(sTAGDAT_TBL.Item(i8Buff), Text_WK_Delimiter, -1, CompareMethod.Text)
 
                 TAG_TEXTBUFF = ""
 
                 If UBound(aTBL) = 0 Then
 
-                    TAG_TEXTBUFF = sTAGDAT_TBL.Item(i8Buff).ToString
+                    TAG_TEXTBUFF = sTAGDAT_TBL.Item(i8Buff)
                 Else
                     ' Only the third field is output, so text after a further delimiter inside the
                     ' data is lost. Text_WK_Delimiter must therefore not occur in tag text.
-                    TAG_TEXTBUFF = aTBL(2).ToString
+                    TAG_TEXTBUFF = aTBL(2)
                 End If
 
                 '空白の調整
                 If Strings.Left(TAG_TEXTBUFF, 1) = Space(1) Then
-                    TAG_DATA = TAG_DATA.ToString + TAG_TEXTBUFF
+                    TAG_DATA = TAG_DATA + TAG_TEXTBUFF
                 Else
-                    TAG_DATA = TAG_DATA.ToString + Space(1) + TAG_TEXTBUFF
+                    TAG_DATA = TAG_DATA + Space(1) + TAG_TEXTBUFF
                 End If
 
             Next

@@ -302,7 +302,7 @@ myReaderClose:
 ExitFor:
                                 If lngCount < 21 Then   'TRCD_DATに該当するタグが存在する時
 
-                                    StatusBar1.Text = "[ " & CStr(lngPointer) & " ] 件目  [ " & TRCD_DAT(ix).TRCD_Name & " ] 処理中 ..."
+                                    StatusBar1.Text = "[ " & lngPointer & " ] 件目  [ " & TRCD_DAT(ix).TRCD_Name & " ] 処理中 ..."
                                     StatusBar1.Refresh()
 
                                     markTag = Mid(TRCD_DAT(ix).TRCD_Tag, lngParaCount, 6) 'マークタグの格納

@@ -462,15 +462,13 @@ establish1:
 
                                 FldItem = FldItem & Wdat & FldInsDat
                             End If
-                            Dim myName As String
                             Try
                                 With cnn
                                     .ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" _
                                                         & System.Windows.Forms.Application.StartupPath & "\BOOKDATA\" _
                                                         & "TrcDB.mdb"
                                 End With
-                                myName = TRCD_DAT(ix).TRCD_Name
-                                Select Case myName
+                                Select Case TRCD_DAT(ix).TRCD_Name
                                     Case "書名ｶﾅ"
                                         TRCD_DAT(ix).TRCD_Name = "書名ふりがな"
                                     Case "著者名ｶﾅ"

@@ -59,7 +59,6 @@ Partial Public Class frm_122_Syosi
         Dim SV_GAKU As String
         Dim Spc1 As String = Space(1)
         Dim PosCnt As Long
-        Dim Rs As OleDb.OleDbDataReader = Nothing
         ' These form-level counters and log texts carry state across lines and records, so
         ' they are reset here. Without this, a second import in the same session would start
         ' with the previous file's TTYPE and Tag_Count.
@@ -248,7 +247,6 @@ Partial Public Class frm_122_Syosi
                     TRC_DBcom.CommandText = Sql
                     TRC_DBcon.Open()
                     TRC_DBrd = TRC_DBcom.ExecuteReader()
-                    Rs = TRC_DBrd
                     If TRC_DBrd.HasRows Then
                         Do While TRC_DBrd.Read()
                             ' i is still 0 from its declaration here and counts the mapping
@@ -276,14 +274,14 @@ Partial Public Class frm_122_Syosi
                                 ' VB compares Nothing as equal to "", so a null tag and a
                                 ' blank tag both skip the store and leave the field's list and
                                 ' overwrite flag unchanged.
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     ' Each field gets its own tag list and overwrite flag, filled
                                     ' from the configured tag text, and the same pair is
                                     ' passed to Tagデータの出力 when a record is written. A new
                                     ' field needs a branch here, a case in the line switch,
                                     ' and a flush step in both flush blocks.
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, MARCNO_ICH, MARCNO_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
@@ -291,168 +289,168 @@ Partial Public Class frm_122_Syosi
                             ' to either the 分類 list or the 媒体 list depending on its length,
                             ' and both joins need a tag list.
                             If TRC_DBrd("台帳フィールド名") = "分類記号" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, BUNRUI_ICH, BUNRUI_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, TAKEI_ICH, TAKEI_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "付記事項" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, FUKI_ICH, FUKI_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "判型" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, HANKEI_ICH, HANKEI_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "価格" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, KAKAKU_ICH, KAKAKU_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "版年" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, HANNEN_ICH, HANNEN_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "頁数" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, PAGE_ICH, PAGE_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "出版社" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, SYUP_ICH, SYUP_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "図書記号" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, TOSYO_ICH, TOSYO_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "別置記号" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, BET_ICH, BET_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "巻冊記号" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, KANSA_ICH, KANSA_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "利用対象" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, RIYO_ICH, RIYO_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "件名" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, KENM_ICH, KENM_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "副書名" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, FKSYO_ICH, FKSYO_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "副書名ｶﾅ" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, FKSYOKANA_ICH, FKSYOKANA_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "書名" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, SYOMEI_ICH, SYOMEI_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "書名ｶﾅ" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, SYOMEIKANA_ICH, SYOMEIKANA_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "著者名" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, TYOSYA_ICH, TYOSYA_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "著者名ｶﾅ" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, TYOSYAKANA_ICH, TYOSYAKANA_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "叢書名等" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, SOSYO_ICH, SOSYO_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "叢書名等ｶﾅ" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, SOSYOKANA_ICH, SOSYOKANA_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "内容紹介" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, NAIYOU_ICH, NAIYOU_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "注記" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, CYUKI_ICH, CYUKI_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
                             If TRC_DBrd("台帳フィールド名") = "ISBN" Then
-                                If TRCD_DAT(i).TRCD_Tag?.ToString.Trim <> "" Then
+                                If TRCD_DAT(i).TRCD_Tag?.Trim <> "" Then
                                     If Not 台帳のTRCDTag格納(TRCD_DAT(i).TRCD_Tag, ISBN_ICH, ISBN_OverWrite) Then
-                                        MessageBox.Show(Rs("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        MessageBox.Show(TRC_DBrd("台帳フィールド名") + "台帳のTRCDTag格納失敗", "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End If
                                 End If
                             End If
@@ -771,16 +769,13 @@ Partial Public Class frm_122_Syosi
                                 End If
                                 If TagCnt > 0 Then
                                     TagNo = i
-                                    Dim strzz As String = TRCD_DAT(TagNo).TRCD_Tag
-                                    Dim strzz2 As String = Mid(TstTag, 1, TagLength)
-
                                     ' The matched prefix is searched for again in the original
                                     ' tag text to get a one-based start for Sec_Nm. For
                                     ' "641C00 642C00" and line tag 642C00, IndexOf gives 7,
                                     ' Pos becomes 8 and Sec_Nm is "642C00". IndexOf finds the
                                     ' first occurrence, so a short prefix can point at an
                                     ' earlier tag that shares it.
-                                    Dim iposUser As Integer = strzz.IndexOf(strzz2)
+                                    Dim iposUser As Integer = TRCD_DAT(TagNo).TRCD_Tag.IndexOf(Mid(TstTag, 1, TagLength))
                                     If iposUser >= 0 Then
                                         Pos = iposUser + 1
                                     End If
@@ -796,9 +791,9 @@ Partial Public Class frm_122_Syosi
                                 ' same field and is shown in the status bar. ToString("#")
                                 ' prints nothing for 0, so the first line of a field shows no
                                 ' number.
-                                If SV_Name.ToString <> TRCD_DAT(TagNo).TRCD_Name.ToString Then
+                                If SV_Name <> TRCD_DAT(TagNo).TRCD_Name Then
                                     SV_NameCnt = 0
-                                    SV_Name = TRCD_DAT(TagNo).TRCD_Name.ToString
+                                    SV_Name = TRCD_DAT(TagNo).TRCD_Name
                                 Else
                                     SV_NameCnt = SV_NameCnt + 1
                                 End If
@@ -876,7 +871,7 @@ Partial Public Class frm_122_Syosi
                                         Text_WK_F11 = ""
                                     Case "叢書名等ｶﾅ"
                                         SosyoKana = ChrChng(ChrChng(TestStr1, "／", ""), "/", " ")
-                                        TstSV = StrConv(SosyoKana.ToString.Trim, vbNarrow)
+                                        TstSV = StrConv(SosyoKana.Trim, vbNarrow)
                                         If TstSV?.ToString.Trim <> "" Then
                                             StrSosyoKana_Tag = Strings.Left(Line, 6)
                                             If データのTag文言格納(TstSV, Line, SOSYOKANA_ICH, StrSosyoKana) Then
@@ -890,7 +885,7 @@ Partial Public Class frm_122_Syosi
                                     Case "叢書名等"
                                         SosyoMei = ""
                                         SosyoMei = ChrChng(ChrChng(ChrChng(TestStr1, "／", ""), "/", " "), "∥", " ")
-                                        TstSV = SosyoMei.ToString.Trim
+                                        TstSV = SosyoMei.Trim
                                         If TstSV?.ToString.Trim <> "" Then
                                             StrSosyo_Tag = Strings.Left(Line, 6)
                                             If データのTag文言格納(TstSV, Line, SOSYO_ICH, StrSosyo) Then
@@ -903,7 +898,7 @@ Partial Public Class frm_122_Syosi
                                         SosyoMei = ""
                                     Case "著者名ｶﾅ"
                                         TyosyaKana = ChrChng(ChrChng(TestStr1, "／", ""), "/", " ")
-                                        TstSV = TyosyaKana.ToString.Trim.Replace(" ", "")
+                                        TstSV = TyosyaKana.Trim.Replace(" ", "")
                                         ' Spaces are removed before the length cap, so the
                                         ' 255-character limit applies to the text without
                                         ' spaces.
@@ -926,7 +921,7 @@ Partial Public Class frm_122_Syosi
                                         ' marks become "-" before storing; 書名 and 副書名 apply
                                         ' the same replacements.
                                         TyosyaMei = ChrChng(ChrChng(ChrChng(ChrChng(ChrChng(TestStr1, "'", "’"), "?", "-"), "／", ""), "/", " "), "∥", " ")
-                                        TstSV = TyosyaMei.ToString.Trim
+                                        TstSV = TyosyaMei.Trim
                                         If TstSV?.ToString.Trim <> "" Then
                                             StrTyosya_Tag = Strings.Left(Line, 6)
                                             If データのTag文言格納(TstSV, Line, TYOSYA_ICH, StrTyosya) Then
@@ -944,7 +939,7 @@ Partial Public Class frm_122_Syosi
                                         ' unlike the non-kana title, where "/" becomes a
                                         ' space.
                                         SyomeiKana = Trim(ChrChng(ChrChng(ChrChng(TestStr1, "－", " "), "／", ""), "/", ""))
-                                        TstSV = SyomeiKana.ToString
+                                        TstSV = SyomeiKana
                                         If TstSV?.ToString.Trim <> "" Then
                                             StrSyomeiKana_Tag = Strings.Left(Line, 6)
                                             If データのTag文言格納(TstSV, Line, SYOMEIKANA_ICH, StrSyomeiKana) Then
@@ -958,7 +953,7 @@ Partial Public Class frm_122_Syosi
                                     Case "書名"
                                         Syomei = ""
                                         Syomei = ChrChng(ChrChng(ChrChng(ChrChng(TestStr1, "'", "’"), "?", "-"), "／", ""), "/", " ")
-                                        TstSV = Syomei.ToString.Trim
+                                        TstSV = Syomei.Trim
                                         If TstSV?.ToString.Trim <> "" Then
                                             StrSyomei_Tag = Strings.Left(Line, 6)
                                             If データのTag文言格納(TstSV, Line, SYOMEI_ICH, StrSyomei) Then
@@ -972,7 +967,7 @@ Partial Public Class frm_122_Syosi
                                     Case "副書名ｶﾅ"
                                         FkSyomeiKana = ""
                                         FkSyomeiKana = Trim(ChrChng(ChrChng(ChrChng(TestStr1, "－", " "), "／", ""), "/", ""))
-                                        TstSV = FkSyomeiKana.ToString.Trim
+                                        TstSV = FkSyomeiKana.Trim
                                         If TstSV?.ToString.Trim <> "" Then
                                             StrFkSyomeiKana_Tag = Strings.Left(Line, 6)
                                             If データのTag文言格納(TstSV, Line, FKSYOKANA_ICH, StrFkSyomeiKana) Then
@@ -986,7 +981,7 @@ Partial Public Class frm_122_Syosi
                                     Case "副書名"
                                         FkSyomei = ""
                                         FkSyomei = ChrChng(ChrChng(ChrChng(ChrChng(TestStr1, "'", "’"), "?", "-"), "／", ""), "/", " ")
-                                        TstSV = FkSyomei.ToString.Trim
+                                        TstSV = FkSyomei.Trim
                                         If TstSV?.ToString.Trim <> "" Then
                                             StrFkSyomei_Tag = Strings.Left(Line, 6)
                                             If データのTag文言格納(TstSV, Line, FKSYO_ICH, StrFkSyomei) Then
@@ -1003,7 +998,7 @@ Partial Public Class frm_122_Syosi
                                         ' Both half- and full-width spaces are removed from
                                         ' subject headings, so words separated by spaces in
                                         ' the data are stored joined.
-                                        TstSV = KenMei.ToString.Trim.Replace(" ", "").Replace("　", "")
+                                        TstSV = KenMei.Trim.Replace(" ", "").Replace("　", "")
                                         If TstSV?.ToString.Trim <> "" Then
                                             StrKenmei_Tag = Strings.Left(Line, 6)
                                             If データのTag文言格納(TstSV, Line, KENM_ICH, StrKenmei) Then
@@ -1056,7 +1051,7 @@ Partial Public Class frm_122_Syosi
                                     Case "利用対象"
                                         RiyoTaiSyo = ""
                                         RiyoTaiSyo = ChrChng(ChrChng(TestStr1, "／", ""), "/", " ")
-                                        TstSV = StrConv(RiyoTaiSyo.ToString.Trim, vbNarrow)
+                                        TstSV = StrConv(RiyoTaiSyo.Trim, vbNarrow)
                                         If TstSV?.ToString.Trim <> "" Then
                                             StrRiyo_Tag = Strings.Left(Line, 6)
                                             If データのTag文言格納(TstSV, Line, RIYO_ICH, StrRiyo) Then
@@ -1135,7 +1130,7 @@ Partial Public Class frm_122_Syosi
                                     ' entirely, so such a line adds nothing to the page list.
                                     Case "頁数"
                                         If Not IsDBNull(TestStr1) Then
-                                            Text_WK_F10 = TestStr1.ToString.Replace("〔", "").Replace("〕", "")
+                                            Text_WK_F10 = TestStr1.Replace("〔", "").Replace("〕", "")
                                             If Text_WK_F10.Contains("冊") Then
                                                 Text_WK_F10 = ""
                                             End If
@@ -1212,7 +1207,7 @@ Partial Public Class frm_122_Syosi
                                                 Scolen = StrConv(TestStr1, vbNarrow)
                                                 KSTStr = System.Text.RegularExpressions.Regex.Replace(Scolen, "[^0-9.]", "")
 
-                                                If KSTStr?.ToString.Trim = "" Then
+                                                If KSTStr?.Trim = "" Then
                                                     TestStr1 = ""
                                                 Else
                                                     '数値かどうか判定
@@ -1257,7 +1252,7 @@ Partial Public Class frm_122_Syosi
                                         TstSV = ""
                                         Text_WK_F13 = ""
                                     Case "付記事項"
-                                        If TestStr1?.ToString.Trim = "" Then
+                                        If TestStr1?.Trim = "" Then
                                             Text_WK_F15 = ""
                                         Else
                                             Text_WK_F15 = ChrChng(TestStr1, "／", "")
@@ -1429,7 +1424,7 @@ Partial Public Class frm_122_Syosi
                                         ' text becomes the empty page piece " ``" when the
                                         ' text is built. With any other tag, the text "仮のTAG"
                                         ' itself is used as the piece.
-                                        aDataArray.Add(SV_GAKU & KariNo & Text_WK_Delimiter & Mid(GakuText, 1, 3) & "C00" & Text_WK_Delimiter & "仮のTAG")
+                                        aDataArray.Add(SV_GAKU & KariNo & Text_WK_Delimiter & KariTag & Text_WK_Delimiter & "仮のTAG")
                                     End If
                                 Next
                                 ' ArrayList.Sort uses the default string comparison, so the
@@ -1452,17 +1447,17 @@ Partial Public Class frm_122_Syosi
                                         ' ``", and "0" gives " 全ﾍﾟｰｼﾞ``". Any other value has
                                         ' its spaces turned into "/" and gets "ﾍﾟｰｼﾞ``"
                                         ' appended.
-                                        If GakSplit(1).ToString = "641C00" Or GakSplit(1).ToString = "642C00" Then
-                                            PageStr = StrConv(GakSplit(2).ToString, vbNarrow).Trim
+                                        If GakSplit(1) = "641C00" Or GakSplit(1) = "642C00" Then
+                                            PageStr = StrConv(GakSplit(2), vbNarrow).Trim
                                             If PageStr = "仮のTAG" Then
                                                 GakPiece = Space(1) & "``"
                                             ElseIf PageStr = "0" Then
                                                 GakPiece = Space(1) & "全ﾍﾟｰｼﾞ``"
                                             Else
-                                                GakPiece = Space(1) & PageStr.ToString.Replace(" ", "/") & "ﾍﾟｰｼﾞ``"
+                                                GakPiece = Space(1) & PageStr.Replace(" ", "/") & "ﾍﾟｰｼﾞ``"
                                             End If
                                         Else
-                                            GakPiece = GakSplit(2).ToString
+                                            GakPiece = GakSplit(2)
                                         End If
                                     End If
                                     ' Pieces with the same three-digit sequence are joined
@@ -1470,16 +1465,16 @@ Partial Public Class frm_122_Syosi
                                     ' For two entries with sequence 001, one holding "算数" and
                                     ' one a page "0", the result is "算数`` 全ﾍﾟｰｼﾞ``".
                                     If SV_GAKU = aDataArray(i).ToString.Substring(0, 3) Then
-                                        If GakuText.ToString?.Trim = "" Then
+                                        If GakuText?.Trim = "" Then
                                             GakuText = GakPiece
                                         Else
-                                            GakuText = GakuText.ToString & "``" & GakPiece
+                                            GakuText = GakuText & "``" & GakPiece
                                         End If
                                     Else
-                                        If GakuText.ToString?.Trim = "" Then
+                                        If GakuText?.Trim = "" Then
                                             GakuText = GakPiece
                                         Else
-                                            GakuText = GakuText.ToString & Space(1) & GakPiece
+                                            GakuText = GakuText & Space(1) & GakPiece
                                         End If
                                         SV_GAKU = aDataArray(i).ToString.Substring(0, 3)
                                     End If
@@ -1553,7 +1548,7 @@ Partial Public Class frm_122_Syosi
                                 If Tagデータの出力(StrKakaku, StrKakaku_Out, KAKAKU_OverWrite) Then
                                     ' Only the first space-separated part of the joined prices
                                     ' is kept, so "1200 1500" gives "1200".
-                                    Dim KakakuSplit() As String = Split(StrKakaku_Out.Trim.ToString, " ", -1, CompareMethod.Text)
+                                    Dim KakakuSplit() As String = Split(StrKakaku_Out.Trim, " ", -1, CompareMethod.Text)
                                     If UBound(KakakuSplit) = 0 Then
                                         Text_WK_Kakaku = StrKakaku_Out.Trim
                                     Else
@@ -1618,7 +1613,7 @@ Partial Public Class frm_122_Syosi
                             If StrKansatu_Cnt > 0 Then
                                 StrKansatu_Out = ""
                                 If Tagデータの出力(StrKansatu, StrKansatu_Out, KANSA_OverWrite) Then
-                                    Text_WK_KanSatu = StrKansatu_Out.ToString.Trim
+                                    Text_WK_KanSatu = StrKansatu_Out.Trim
                                 End If
                             End If
                             StrKansatu_Cnt = 0
@@ -1834,7 +1829,7 @@ Partial Public Class frm_122_Syosi
                                 Else
                                     KariNo = "099"
                                 End If
-                                aDataArray.Add(SV_GAKU & KariNo & Text_WK_Delimiter & Mid(GakuText, 1, 3) & "C00" & Text_WK_Delimiter & "仮のTAG")
+                                aDataArray.Add(SV_GAKU & KariNo & Text_WK_Delimiter & KariTag & Text_WK_Delimiter & "仮のTAG")
                             End If
                         Next
                         aDataArray.Sort()
@@ -1846,30 +1841,30 @@ Partial Public Class frm_122_Syosi
                             If UBound(GakSplit) = 0 Then
                                 GakPiece = aDataArray(i).ToString.Replace(" ", String.Empty)
                             Else
-                                If GakSplit(1).ToString = "641C00" Or GakSplit(1).ToString = "642C00" Then
-                                    PageStr = StrConv(GakSplit(2).ToString, vbNarrow).Trim
+                                If GakSplit(1) = "641C00" Or GakSplit(1) = "642C00" Then
+                                    PageStr = StrConv(GakSplit(2), vbNarrow).Trim
                                     If PageStr = "仮のTAG" Then
                                         GakPiece = Space(1) & "``"
                                     ElseIf PageStr = "0" Then
                                         GakPiece = Space(1) & "全ﾍﾟｰｼﾞ``"
                                     Else
-                                        GakPiece = Space(1) & PageStr.ToString.Replace(" ", "/") & "ﾍﾟｰｼﾞ``"
+                                        GakPiece = Space(1) & PageStr.Replace(" ", "/") & "ﾍﾟｰｼﾞ``"
                                     End If
                                 Else
-                                    GakPiece = GakSplit(2).ToString
+                                    GakPiece = GakSplit(2)
                                 End If
                             End If
                             If SV_GAKU = aDataArray(i).ToString.Substring(0, 3) Then
-                                If GakuText.ToString?.Trim = "" Then
+                                If GakuText?.Trim = "" Then
                                     GakuText = GakPiece
                                 Else
-                                    GakuText = GakuText.ToString & "``" & GakPiece
+                                    GakuText = GakuText & "``" & GakPiece
                                 End If
                             Else
-                                If GakuText.ToString?.Trim = "" Then
+                                If GakuText?.Trim = "" Then
                                     GakuText = GakPiece
                                 Else
-                                    GakuText = GakuText.ToString & Space(1) & GakPiece
+                                    GakuText = GakuText & Space(1) & GakPiece
                                 End If
                                 SV_GAKU = aDataArray(i).ToString.Substring(0, 3)
                             End If
@@ -1936,7 +1931,7 @@ Partial Public Class frm_122_Syosi
                         If Tagデータの出力(StrKakaku, StrKakaku_Out, KAKAKU_OverWrite) Then
                             ' Same rule as inside the loop: only the first space-separated
                             ' price is kept.
-                            Dim KakakuSplit() As String = Split(StrKakaku_Out.Trim.ToString, " ", -1, CompareMethod.Text)
+                            Dim KakakuSplit() As String = Split(StrKakaku_Out.Trim, " ", -1, CompareMethod.Text)
                             If UBound(KakakuSplit) = 0 Then
                                 Text_WK_Kakaku = StrKakaku_Out.Trim
                             Else
@@ -2001,7 +1996,7 @@ Partial Public Class frm_122_Syosi
                     If StrKansatu_Cnt > 0 Then
                         StrKansatu_Out = ""
                         If Tagデータの出力(StrKansatu, StrKansatu_Out, KANSA_OverWrite) Then
-                            Text_WK_KanSatu = StrKansatu_Out.ToString.Trim
+                            Text_WK_KanSatu = StrKansatu_Out.Trim
                         End If
                     End If
                     StrKansatu_Cnt = 0
