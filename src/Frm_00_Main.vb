@@ -314,7 +314,6 @@ Public Class Frm_00_Main
         Dim cm As New SqlCommand
         Dim dr As SqlDataReader
         Dim sCOL As String = ""
-        Dim sWHERE As String
 
         Try
             With cn
@@ -397,8 +396,6 @@ Public Class Frm_00_Main
         '-------------------------------------------------------------------------------
         Dim cn As New SqlConnection
         Dim cm As New SqlCommand
-        Dim strSQLc As String
-        Dim strSQLd As String
         Dim strSQL As String
         Dim strBkupPath As String
         Dim dtmToDay As DateTime = DateTime.Now

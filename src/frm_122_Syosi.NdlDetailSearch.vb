@@ -168,8 +168,6 @@ Partial Public Class frm_122_Syosi
     Private Sub CreateDG_MeiboList_JPN2()
         Dim Cn As New SqlConnection
         Dim Cm As New SqlCommand
-        Dim strKey As String
-        Dim JsonData As Object
 
         Dim i As Integer = 0
 
@@ -190,10 +188,7 @@ Partial Public Class frm_122_Syosi
         Dim buffKey As String = ""
         Dim buffRadio As String = ""
         Dim ISBNtest As String = ""
-        Dim cntON As Double
 
-        Dim strKey2 As String
-        Dim st As String
 
 
         tblDate.Rows.Clear()
@@ -223,17 +218,9 @@ Partial Public Class frm_122_Syosi
             tblDate.Columns.Add(New DataColumn("注記", GetType(String))) '注記
             tblDate.Columns.Add(New DataColumn("図書記号", GetType(String))) '図書記号
         End If
-        Dim filePath As String
-        Dim strhtml As String
-        Dim TargetStr As String
-        Dim TargetStr2 As String
-        Dim ImportNum As Long
         Dim ImportNumMax As Integer
-        Dim intLeftFrom As Integer
-        Dim arrStr As Object
         Dim xmlDom As New System.Xml.XmlDocument()
         Dim arr_Extent As Object
-        Dim sb As System.Text.StringBuilder
         Dim control_num As String = ""
         Dim cnt As Integer = 0
         Dim page As Integer = 0
@@ -247,7 +234,6 @@ Partial Public Class frm_122_Syosi
         Dim ALSeaCnt As Integer = 0
         Dim MojiCheck As Integer = 0
         Dim Moji As String = ""
-        Dim Para As String
 
         ' With an ISBN entered, all other fields are ignored, and hyphens are removed before the
         ' lookup.

@@ -85,19 +85,14 @@ Partial Public Class frm_122_Syosi
         Dim flg As Integer          'MARCデータ存在フラグ
         Dim flg001 As Integer
         Dim strSQL As String        'SQL作業用
-        Dim strSQL_Nocs As String   'ﾉｯｸスの書名用のSQL作業用
         Dim Da_RecCnt_Nocs As Long  'ﾉｯｸスﾃｰﾌﾞﾙの書名チェック用レコード数
         Dim rs_Dat As OleDbDataReader   'レコードセットオブジェクト
-        Dim rs_Nocs As OleDbDataReader  'レコードセットオブジェクト
         Dim String_001 As String    'MARC 001フィールド
-        Dim String_001X As String    'WORK 001項目
         Dim String_txt As String       '書名用文字列
         Dim strREC_ID As String     '１レコード内タグ名
         Dim strREC_ID3 As String    '１レコード内タグ名３桁
-        Dim Nocs_Tag_ID As String   'ﾉｯｸスタグ名
         Dim Nocs_Name As String     'ﾉｯｸス項目名(Nocsﾃｰﾌﾞﾙから引き当て)
         Dim WK_Nocs_Name As String  '項目名(ﾖﾐｺﾐ用ﾜｰｸ)
-        Dim WK_Name As String       '項目名(ﾖﾐｺﾐ用ﾜｰｸ)
         Dim intI As Long
         Dim intREC_CNT2 As Long
         Dim WK_Data As String
@@ -497,8 +492,6 @@ Partial Public Class frm_122_Syosi
 
         Dim conn As New OleDbConnection
         Dim cm As New OleDbCommand
-        Dim SqlField As String
-        Dim SqlValue As String
         Dim strSQL As String
         '分冊からの作成のため、登録番号の最大でない場合がある
         IN_ID = CDbl(IN_ID) + 1
@@ -590,11 +583,8 @@ Partial Public Class frm_122_Syosi
         ' "B") gives "a Bc".
         Dim Li_Length As Long      '対象文字列の桁数
         Dim intI As Long           'ループカウンター用
-        Dim intN As Long           'ループカウンター用
         Dim strOut As String       'WORKの標題・著者・内容（不要文字の次の文字以降）
         Dim strSubDiv As String    '【】内の文字列（スペース区切り文字列）
-        Dim strWork1 As String
-        Dim strOutWork As String
         'WORK初期化
         Li_Length = Len(Instring)
 

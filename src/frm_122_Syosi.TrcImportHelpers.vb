@@ -250,7 +250,6 @@ Partial Public Class frm_122_Syosi
     Private Function データのTag文言格納(sData_Text As String, sIn_Text As String, sTAG_SRTNo As List(Of String), ByRef TAGDAT_TBL As List(Of String)) As Boolean
 
         Dim TAGDAT_Buff As String
-        Dim TAG_IDX As String = ""
         Dim sOUT_SEQ_VAL As String
         Dim sOUT_KEY_VAL As String
 
@@ -258,10 +257,8 @@ Partial Public Class frm_122_Syosi
         Try
 
             Dim Buff_TAG010 As String
-            Dim iTAG_IDX As Integer
             Dim i As Long
 
-            iTAG_IDX = iTAG_IDX + 1
 
             Buff_TAG010 = Strings.Left(sIn_Text, 6)
             sOUT_KEY_VAL = 999

@@ -51,7 +51,6 @@ Partial Public Class frm_122_Syosi
         Dim 受入日sav As Object = ""
         Dim 価格sav As Object = ""
         Dim 登録番号sav As Object = ""
-        Dim 付記事項sav As Object = ""
 
         Dim 書名マーク As String
         Dim 書名ふりがなマーク As String
@@ -61,7 +60,6 @@ Partial Public Class frm_122_Syosi
         Dim 著者名ふりがなマーク As String
         Dim 件名マーク As String
         Dim int連番 As Integer
-        Dim strManageNoSave As String
 
         objOpenFile.Title = "TRCDダウンロードデータを指定してください。"
         objOpenFile.InitialDirectory = System.Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
@@ -170,7 +168,6 @@ myReaderClose:
                     著者名ふりがなマーク = ""
                     件名マーク = ""
                     int連番 = 0
-                    strManageNoSave = ""
 
                     FileOpen(ReadID, strFileBack, OpenMode.Input, , )
                     StatusBar1.Text = "[ " & strFileBack & " ] を読み込み中..."
@@ -642,7 +639,6 @@ ExitSelect:
                                     巻冊記号sav = ""
                                     受入日sav = ""
                                     価格sav = ""
-                                    付記事項sav = ""
 
                                 End If
 
@@ -657,7 +653,6 @@ ExitSelect:
                             著者名ふりがなマーク = ""
                             件名マーク = ""
 
-                            strManageNoSave = ""
 
                             lngPointer = lngPointer + 1
 

@@ -174,7 +174,6 @@ Partial Public Class frm_122_Syosi
                     Dim FldVal905 As String = ""
                     Dim FldVal906 As String = ""
                     Dim FldVal907 As String = ""
-                    Dim FldVal508 As Integer = 0
                     Dim FldVal453 As String = ""
                     Dim FldVal454 As String = ""
 

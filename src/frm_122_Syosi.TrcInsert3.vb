@@ -45,7 +45,6 @@ Partial Public Class frm_122_Syosi
         Dim SV_NameCnt As Integer
         Dim OpenFd As New OpenFileDialog()
         Dim ST_Moji_Code As Integer
-        Dim tBuf As String = ""
         Dim PATHMEI As String
         Dim strfilename As String
         Dim Line As String
@@ -53,11 +52,9 @@ Partial Public Class frm_122_Syosi
         Dim TestStr1 As String
         Dim TagNo As Long
         Dim JPTR As Long
-        Dim WritText As Object = Nothing
         Dim TstSV As Object = Nothing
         Dim Sec_Nm As String
         Dim SV_GAKU As String
-        Dim Spc1 As String = Space(1)
         Dim PosCnt As Long
         ' These form-level counters and log texts carry state across lines and records, so
         ' they are reset here. Without this, a second import in the same session would start
@@ -561,7 +558,6 @@ Partial Public Class frm_122_Syosi
                 Dim TyosyaMei As String = ""
                 Dim TyosyaKana As String = ""
                 Dim KenMei As String = ""
-                Dim Cnt As Integer = 0
                 Dim aDataArray As New ArrayList
                 Dim GakuText As String = ""
                 Dim StrMarcNo As List(Of String) = New List(Of String)
@@ -707,7 +703,6 @@ Partial Public Class frm_122_Syosi
                                 TestStr1 = Mid(Line, 12)
                                 TestStr1 = Trim(Strings.Left(TestStr1, Math.Max(Len(TestStr1) - 1, 0)))
                             End If
-                            WritText = DBNull.Value
                             TstSV = DBNull.Value
                             Sec_Nm = ""
                             TagNo = 0
@@ -1327,7 +1322,6 @@ Partial Public Class frm_122_Syosi
                                 Text_WK_F21 = Text_WK_F21 & "　" & Trim(ChrChng(ChrChng(TestStr1, "'", "’"), "?", "-"))
                                 Text_WK_F21 = Trim(Text_WK_F21)
                             End If
-                            Dim O_Line As Object = ""
                         End If
                     Else
                         ' Header lines drive the record state. A ** ML line raises TTYPE to 2
@@ -1623,7 +1617,6 @@ Partial Public Class frm_122_Syosi
                             If StrRiyo_Cnt > 0 Then
                                 StrRiyo_Out = ""
                                 If Tagデータの出力(StrRiyo, StrRiyo_Out, RIYO_OverWrite) Then
-                                    Dim RiyoLen As Integer = Len(StrRiyo_Out)
                                     ' Codes are replaced by their name plus a space, in the
                                     ' longest-first order loaded above. UBound 0 means the
                                     ' code table was empty, and the text is kept as it is.
@@ -2006,7 +1999,6 @@ Partial Public Class frm_122_Syosi
                     If StrRiyo_Cnt > 0 Then
                         StrRiyo_Out = ""
                         If Tagデータの出力(StrRiyo, StrRiyo_Out, RIYO_OverWrite) Then
-                            Dim RiyoLen As Integer = Len(StrRiyo_Out)
                             ' Same longest-first replacement as inside the loop; an empty code
                             ' table leaves the text as it is.
                             If UBound(TRC_CD) <> 0 Then
