@@ -6,7 +6,7 @@ Partial Public Class frm_122_Syosi
 
     ''' <summary>
     ''' Runs the catalogue search from the entered terms, fills tblDate with one row per accepted
-    ''' item and binds it to Grid_Date. The item being read is held in the fields at 12-31.
+    ''' item and binds it to Grid_Date. The item being read is held in the txt_ fields.
     ''' </summary>
     Private Sub CreateDG_MeiboList_JPN()
 
@@ -306,7 +306,7 @@ Partial Public Class frm_122_Syosi
                                                                                         txt_Cost = tmp_price
                                                                                     End If
                                                                                 Case "extent"    '大きさ
-                                                                                    ' Same split as at 332.
+                                                                                    ' Same split as in the outer "extent" case.
                                                                                     buff = Split(reader_2.ReadString, " ; ")
 
                                                                                     txt_Page = StrConv(buff(0), vbNarrow)
@@ -477,13 +477,13 @@ Partial Public Class frm_122_Syosi
                                             End If
                                         ' Reached on both the end tag of one item and the start
                                         ' tag of the next. Only an item whose link passed the
-                                        ' check at 234 (Cnt_Link = 1) is added; items left at 0 or
+                                        ' link check (Cnt_Link = 1) is added; items left at 0 or
                                         ' set to 9 are dropped. Every per-item field is then reset
                                         ' so nothing leaks into the next record.
                                         Case "item"
                                             If Cnt_Link < 9 And Cnt_Link > 0 Then
                                                 ' Values are positional and fill the first 18
-                                                ' columns of 57-77 in that order; the last three
+                                                ' columns made at the top in that order; the last three
                                                 ' columns stay null, so reordering the columns means
                                                 ' reordering this array. txt_Year and txt_Cost must
                                                 ' convert to the Integer and Long columns here, and
@@ -522,7 +522,7 @@ Partial Public Class frm_122_Syosi
                                     ' Cnt_DataN is fixed by the first pass, so with 100 or more
                                     ' items this fires on the first node after the first item
                                     ' starts, before any row is added. Setting i = 2 then skips
-                                    ' the caption update at 497.
+                                    ' the caption update after the loop.
                                     If Cnt_DataN >= 100 Then
                                         MessageBox.Show("検索件数が100件を超えました。検索条件を追加して、再度検索してください。", "国立国会図書館データ検索エラー", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Hand)
                                         i = 2
@@ -532,7 +532,7 @@ Partial Public Class frm_122_Syosi
                         End Select
                         ' i = 1 set in the RDF cases only ends those inner loops, and by the time
                         ' this runs the item loop has read the whole feed. Only i = 2 changes the
-                        ' outcome, at 497.
+                        ' outcome, at the caption update after the loop.
                         If i > 0 Then
                             Exit While
                         End If
@@ -562,8 +562,8 @@ Partial Public Class frm_122_Syosi
                 Connect.Close()
             End If
         End Try
-        ' Resets the per-item fields for the next search. The exits at 212 and 512 skip this
-        ' reset, so values can carry over to the next call.
+        ' Resets the per-item fields for the next search. The exits on an empty feed and in the
+        ' Catch skip this reset, so values can carry over to the next call.
         Cnt_Link = 0
         txt_Author_Y = ""
         txt_Matter = ""
